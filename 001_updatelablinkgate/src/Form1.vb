@@ -1,0 +1,41 @@
+Imports System.IO
+
+Public Class Form1
+
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+
+    End Sub
+
+    Public Sub Download()
+
+        Dim sourceFile As String = My.Application.Info.DirectoryPath
+        Dim destinationFile As String = sourceFile & "\lablinkgate.exe"
+        If System.IO.File.Exists(destinationFile) = True Then
+            System.IO.File.Delete(destinationFile)
+        End If
+
+
+        Dim fileURL As String = "http://203.0.113.10:8210/scanchart/uploads/lablinkgate.exe"
+        Dim myFileName As String
+
+        ' Get the name of the file from the FileURL
+        myFileName = My.Computer.FileSystem.GetName(fileURL)
+        Dim myFile As String = sourceFile
+        Dim myDestinationFile As String = myFile & "\" & myFileName
+        Try
+            My.Computer.Network.DownloadFile(fileURL, myDestinationFile)
+
+            MsgBox("ปรับปรุงโปรแกรมสำเร็จ  ระบบจะปิดโปรแกรม กรุณาเข้าใช้งานใหม่", MsgBoxStyle.Information, "ผลการอัปเดต")
+            End
+        Catch ex As Exception
+            MsgBox("ปรับปรุงโปรแกรมไม่สำเร็จ  กรุณาเข้าใช้งานใหม่", MsgBoxStyle.Critical, "ผลการอัปเดต")
+        End Try
+
+    End Sub
+
+    Private Sub ButtonX1_Click(sender As Object, e As EventArgs) Handles ButtonX1.Click
+        Download()
+    End Sub
+
+
+End Class
