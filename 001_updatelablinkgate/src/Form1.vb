@@ -15,7 +15,7 @@ Public Class Form1
         End If
 
 
-        Dim fileURL As String = "http://203.0.113.10:8210/scanchart/uploads/lablinkgate.exe"
+        Dim fileURL As String = My.Settings.UpdateUrl
         Dim myFileName As String
 
         ' Get the name of the file from the FileURL

@@ -43,5 +43,30 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost:8210/scanchart/uploads/lablinkgate.exe")>  _
+        Public ReadOnly Property UpdateUrl() As String
+            Get
+                Return CType(Me("UpdateUrl"),String)
+            End Get
+        End Property
     End Class
+End Namespace
+
+Namespace My
+    
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Module MySettingsProperty
+        
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As Global.updatelablinkgate.My.MySettings
+            Get
+                Return Global.updatelablinkgate.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace

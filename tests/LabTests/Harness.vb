@@ -1,0 +1,128 @@
+' Test helpers: the lab server stand-in on a free port with a fresh database, the programs'
+' server setting pointed at it, message boxes read and answered while a form's action runs,
+' and key presses sent to controls as a user's keyboard would.
+Public Module Harness
+    Public ReadOnly Root As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Harness).Assembly.Location), "..", ".."))
+    Public ReadOnly Bin As String = Path.Combine(Root, "bin")
+    Public DbFile As String
+    Public Uploads As String
+    Private _server As Process
+    Private _url As String
+
+    ''' <summary>The stand-in's address; it is started once for the whole run.</summary>
+    Public Function ServerUrl() As String
+        If _url Is Nothing Then
+            Dim dir = Path.Combine(Path.GetTempPath(), "labtests-" & Guid.NewGuid().ToString("N"))
+            Uploads = Path.Combine(dir, "uploads")
+            Directory.CreateDirectory(Uploads)
+            DbFile = Path.Combine(dir, "lab.db")
+            Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            listener.Start()
+            Dim port = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+            listener.Stop()
+            Dim psi As New ProcessStartInfo("dotnet", String.Format("""{0}"" --port {1} --db ""{2}"" --uploads ""{3}""", Path.Combine(Bin, "labserver", "labserver.dll"), port, DbFile, Uploads))
+            psi.UseShellExecute = False
+            _server = Process.Start(psi)
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub(s, e) StopServer()
+            Dim url = "http://localhost:" & port
+            For i = 1 To 100
+                Try
+                    Using client As New Net.WebClient
+                        client.DownloadString(url & "/loadversion")
+                    End Using
+                    Exit For
+                Catch ex As Net.WebException
+                    Threading.Thread.Sleep(200)
+                End Try
+            Next
+            _url = url
+        End If
+        Return _url
+    End Function
+
+    Public Sub StopServer()
+        If _server IsNot Nothing AndAlso Not _server.HasExited Then _server.Kill()
+    End Sub
+
+    ''' <summary>Points both programs' server setting at the stand-in.</summary>
+    Public Sub UseServer()
+        Dim url = ServerUrl()
+        WindowsApp1.My.MySettings.Default.Item("ServerUrl") = url
+        pcc.My.MySettings.Default.Item("ServerUrl") = url
+    End Sub
+
+    ''' <summary>Runs SQL on the stand-in's database with the sqlite3 shell, values as parameters @p0, @p1, ...</summary>
+    Public Function Sql(text As String, ParamArray args() As Object) As String
+        ServerUrl()
+        Dim psi As New ProcessStartInfo("sqlite3", """" & DbFile & """")
+        psi.UseShellExecute = False
+        psi.RedirectStandardInput = True
+        psi.RedirectStandardOutput = True
+        Using p = Process.Start(psi)
+            For i = 0 To args.Length - 1
+                p.StandardInput.WriteLine(".parameter set @p{0} ""'{1}'""", i, CStr(args(i)).Replace("'", "''"))
+            Next
+            p.StandardInput.WriteLine(text & ";")
+            p.StandardInput.Close()
+            Dim output = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return output.Trim()
+        End Using
+    End Function
+
+    ''' <summary>Runs action; each message box it opens is read and closed with answer. Returns their texts.</summary>
+    Public Function Boxes(action As Action, Optional answer As DialogResult = DialogResult.OK) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim boxType = GetType(MessageBox).GetNestedType("MessageBoxForm", Reflection.BindingFlags.NonPublic)
+        Dim textField = boxType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Using timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick, Sub(s, e)
+                                       For Each frm In Application.OpenForms.Cast(Of Form).ToList()
+                                           If frm.GetType() Is boxType AndAlso frm.Visible Then
+                                               texts.Add(CStr(textField.GetValue(frm)))
+                                               frm.DialogResult = answer
+                                           End If
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+        Return texts
+    End Function
+
+    ''' <summary>Lets the forms handle their pending messages for a while.</summary>
+    Public Sub Pump(Optional ms As Integer = 300)
+        Dim until = Now.AddMilliseconds(ms)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop While Now < until
+    End Sub
+
+    ''' <summary>Sends a typed character to a control, as the keyboard does.</summary>
+    Public Sub Press(target As Control, key As Char)
+        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {New KeyPressEventArgs(key)})
+    End Sub
+
+    ''' <summary>Opens frmMain as the program does and signs in through its login screen, answering No to an update offer.</summary>
+    Public Function SignIn(user As String, password As String) As frmMain
+        UseServer()
+        Dim main As New frmMain
+        main.Show()
+        main.Activate()
+        Pump()
+        Dim login = main.MdiChildren.OfType(Of frmLogin).Single()
+        login.txtUsername.Text = user
+        login.txtPassword.Text = password
+        Boxes(Sub() login.btnOK.PerformClick(), DialogResult.No)
+        Pump()
+        Return main
+    End Function
+
+    ''' <summary>Opens a screen from the main menu and returns it.</summary>
+    Public Function Open(Of T As Form)(main As frmMain, item As ToolStripMenuItem) As T
+        item.PerformClick()
+        Pump()
+        Return main.MdiChildren.OfType(Of T).Single()
+    End Function
+End Module
