@@ -104,6 +104,45 @@ Public Module Harness
         GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {New KeyPressEventArgs(key)})
     End Sub
 
+    ''' <summary>Starts a built program under Mono as the README does.</summary>
+    Public Function StartMono(exe As String, Optional args As String = "") As Process
+        Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & args)
+        psi.UseShellExecute = False
+        psi.WorkingDirectory = Path.GetDirectoryName(exe)
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Return Process.Start(psi)
+    End Function
+
+    ''' <summary>Runs xdotool and returns what it printed.</summary>
+    Public Function Xdo(args As String) As String
+        Dim psi As New ProcessStartInfo("xdotool", args)
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        Using x = Process.Start(psi)
+            Dim output = x.StandardOutput.ReadToEnd()
+            x.WaitForExit()
+            Return output.Trim()
+        End Using
+    End Function
+
+    ''' <summary>Waits up to 20 s for a shown window whose title contains the text; its id, or "" when none came or p ended.</summary>
+    Public Function WaitWindow(title As String, Optional p As Process = Nothing) As String
+        For i = 1 To 40
+            For Each id In Xdo("search --onlyvisible --name .").Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+                If Xdo("getwindowname " & id).Contains(title) Then Return id
+            Next
+            If p IsNot Nothing AndAlso p.WaitForExit(0) Then Return ""
+            Threading.Thread.Sleep(500)
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>Presses a key in a window, as a user at the keyboard does.</summary>
+    Public Sub KeyIn(window As String, key As String)
+        Xdo("windowactivate --sync " & window)
+        Xdo("key " & key)
+    End Sub
+
     ''' <summary>Opens frmMain as the program does and signs in through its login screen, answering No to an update offer.</summary>
     Public Function SignIn(user As String, password As String) As frmMain
         UseServer()
