@@ -57,8 +57,8 @@ Public Class frmSendLab
             TextBoxX4.Enabled = True
             ButtonX2.Enabled = True
             TextBoxX4.Focus()
-            ' History is queried with the HN search box text and this unit's pcu_code.
-            ListLab("/listsendlab?hn=", txtSearchHn.Text, "&pcucode=" & db.pcu_code)
+            ' History is queried with the found patient's HN and this unit's pcu_code.
+            ListLab("/listsendlab?hn=", txtHn.Text, "&pcucode=" & db.pcu_code)
         Catch ex As Exception
             MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหากรุณาลงทะเบียน", MsgBoxStyle.Critical, "ผลการค้นหา")
             ClearData()

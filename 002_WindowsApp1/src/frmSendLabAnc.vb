@@ -59,13 +59,13 @@ Public Class frmSendLabAnc
                 ButtonX4.Enabled = True
                 ButtonX5.Enabled = True
                 txtSearchLab.Focus()
-                ListLab("/listsendlab?hn=", txtSearchHn.Text, "&pcucode=" & pcu_code)
+                ListLab("/listsendlab?hn=", txtHn.Text, "&pcucode=" & pcu_code)
             Else
 
                 ButtonX2.Enabled = True
                 TextBoxX4.Enabled = True
                 TextBoxX4.Focus()
-                ListLab("/listsendlab?hn=", txtSearchHn.Text, "&pcucode=" & pcu_code)
+                ListLab("/listsendlab?hn=", txtHn.Text, "&pcucode=" & pcu_code)
             End If
 
 

@@ -75,7 +75,7 @@ Public Class frmpap
             Me.ButtonX1.Enabled = True
             Me.ButtonX1.Focus()
             Me.ButtonX2.Enabled = True
-            ListLab("/listsendlab?hn=", txtSearchHn.Text, "&pcucode=" & pcu_code)
+            ListLab("/listsendlab?hn=", txtHn.Text, "&pcucode=" & pcu_code)
             ' This passes the current lab search text, which is usually empty right after a
             ' lookup.
             SearchLab(txtSearchLab.Text, "/labname?labname=", "&typelab=3")

@@ -149,7 +149,11 @@ Public Module Harness
         Dim main As New frmMain
         main.Show()
         main.Activate()
-        Pump()
+        ' The login's last line enables the menu of Form.ActiveForm: wait for the window manager.
+        For i = 1 To 50
+            Pump(100)
+            If Form.ActiveForm Is main Then Exit For
+        Next
         Dim login = main.MdiChildren.OfType(Of frmLogin).Single()
         login.txtUsername.Text = user
         login.txtPassword.Text = password
