@@ -65,16 +65,16 @@ Public Class frmLogin
                     Dim fms As New frmMain
 
 
+                    Me.MdiParent.MainMenuStrip.Enabled = True
                     Me.Close()
-                    System.Windows.Forms.Form.ActiveForm.MainMenuStrip.Enabled = True
 
                 End If
             Else
                 Dim fms As New frmMain
 
 
+                Me.MdiParent.MainMenuStrip.Enabled = True
                 Me.Close()
-                System.Windows.Forms.Form.ActiveForm.MainMenuStrip.Enabled = True
 
 
             End If

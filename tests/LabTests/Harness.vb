@@ -106,10 +106,12 @@ Public Module Harness
 
     ''' <summary>Starts a built program under Mono as the README does.</summary>
     Public Function StartMono(exe As String, Optional args As String = "") As Process
+        Pump() ' lets the windows of this process's closed forms go first
         Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & args)
         psi.UseShellExecute = False
         psi.WorkingDirectory = Path.GetDirectoryName(exe)
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        psi.EnvironmentVariables("MONO_PATH") = psi.WorkingDirectory
         Return Process.Start(psi)
     End Function
 
@@ -125,11 +127,11 @@ Public Module Harness
         End Using
     End Function
 
-    ''' <summary>Waits up to 20 s for a shown window whose title contains the text; its id, or "" when none came or p ended.</summary>
+    ''' <summary>Waits up to 20 s for a shown window whose title starts with the text; its id, or "" when none came or p ended.</summary>
     Public Function WaitWindow(title As String, Optional p As Process = Nothing) As String
         For i = 1 To 40
             For Each id In Xdo("search --onlyvisible --name .").Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
-                If Xdo("getwindowname " & id).Contains(title) Then Return id
+                If Xdo("getwindowname " & id).StartsWith(title) Then Return id
             Next
             If p IsNot Nothing AndAlso p.WaitForExit(0) Then Return ""
             Threading.Thread.Sleep(500)
