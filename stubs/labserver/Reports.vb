@@ -92,8 +92,6 @@ Public Module Reports
                     If t Is Nothing Then t = one Else t.Merge(one)
                 Next
                 Return ToJson(t)
-            Case "/labfiles"
-                Return ToJson(Query("SELECT labname FROM lab WHERE labcode = @p0", q("labcode")))
             Case "/showlabpcu", "/showlabadmin"
                 Dim admin = path = "/showlabadmin"
                 Return ToJson(Query("SELECT " & If(admin, "COALESCE(o.pcucode, '') AS pcucode, COALESCE(u.pcuname, '') AS pcuname, ", "") & "b.senddate, b.sendtime, b.ln, " & PERSON &
