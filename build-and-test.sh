@@ -12,7 +12,7 @@ runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.conso
 mkdir -p bin/run
 cd bin/run
 status=0
-xvfb-run -a sh -c "openbox & sleep 1; mono '$runner' ../tests/LabTests.dll -parallel none -noappdomain -xml results.xml" || status=$?
+xvfb-run -a -s "-screen 0 1920x1080x24" sh -c "openbox & sleep 1; mono '$runner' ../tests/LabTests.dll -parallel none -noappdomain -xml results.xml" || status=$?
 python3 - <<'PY'
 import xml.etree.ElementTree as et
 a = et.parse('results.xml').getroot().find('assembly')

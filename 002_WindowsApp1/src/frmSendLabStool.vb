@@ -203,8 +203,9 @@ Public Class frmSendLabStool
 
     Private Sub DataGridViewX1_CellContentDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridViewX1.CellContentDoubleClick
 
-        ' A double-click on the column header gives row index -1.
-        If e.RowIndex = -1 Then
+        ' A double-click on the column header gives row index -1. While SearchLab has bound the
+        ' picked-items grid to the search result, the listed tests are the picked ones.
+        If e.RowIndex = -1 OrElse DataGridViewX3.DataSource IsNot Nothing Then
 
             Return
         End If

@@ -277,6 +277,7 @@ Public Class frmexportanc
         ' These calls send no body. They all return before ShowAnc reads the rows, so the grid
         ' reflects every update in this list.
         updatetableabo()
+        updatetablerh()
         updatetablehct()
         updatetablemcv()
         updatetablemch()

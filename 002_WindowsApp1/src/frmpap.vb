@@ -255,8 +255,9 @@ Public Class frmpap
     End Sub
 
     Private Sub DataGridViewX1_CellContentDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridViewX1.CellContentDoubleClick
-        ' A row index of -1 is the header row.
-        If e.RowIndex = -1 Then Return
+        ' A row index of -1 is the header row. While SearchLab has bound the picked-items grid to
+        ' the search result, the listed tests are the picked ones.
+        If e.RowIndex = -1 OrElse DataGridViewX3.DataSource IsNot Nothing Then Return
 
         Dim labcode As String
         Dim labname As String

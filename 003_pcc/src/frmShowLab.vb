@@ -134,7 +134,7 @@ Public Class frmShowLab
 
     End Sub
 
-    Private Sub DataGridViewX1_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridViewX1.KeyDown
+    Private Sub DataGridViewX1_KeyUp(sender As Object, e As KeyEventArgs) Handles DataGridViewX1.KeyUp
         If DataGridViewX1.SelectedRows.Count = 0 Then Exit Sub
         pLn = Convert.ToString(DataGridViewX1.SelectedRows(0).Cells.Item(0).Value)
         If pLn = "" Then

@@ -1,5 +1,5 @@
 ' A small stand-in for the DotNetBar controls, written for this project from its callers:
-' LabelX and ButtonX, a Label and a Button with the extra properties the designers set.
+' LabelX and ButtonX, a Label and a Button with the extra properties the designers set; they draw their own text.
 Namespace DevComponents.DotNetBar
 
     Public Class LabelX
@@ -25,6 +25,11 @@ Namespace DevComponents.DotNetBar
                 End Select
             End Set
         End Property
+
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            Caption.Draw(e.Graphics, Me, If(mTextAlignment = StringAlignment.Center, TextFormatFlags.HorizontalCenter,
+                                            If(mTextAlignment = StringAlignment.Far, TextFormatFlags.Right, TextFormatFlags.Left)))
+        End Sub
     End Class
 
     Public Class ButtonX
@@ -32,6 +37,41 @@ Namespace DevComponents.DotNetBar
 
         ''' <summary>Colour set of the button; kept only.</summary>
         Public Property ColorTable As eButtonColor
+
+        Private painting As Boolean
+
+        ''' <summary>Empty while the Button draws its face, so that only OnPaint draws the text.</summary>
+        Public Overrides Property Text As String
+            Get
+                Return If(painting, "", MyBase.Text)
+            End Get
+            Set(value As String)
+                MyBase.Text = value
+            End Set
+        End Property
+
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            painting = True
+            MyBase.OnPaint(e)
+            painting = False
+            Caption.Draw(e.Graphics, Me, TextFormatFlags.HorizontalCenter)
+        End Sub
     End Class
+
+    ''' <summary>
+    ''' Draws the text of a LabelX or ButtonX on one line at its alignment, centred vertically and not
+    ''' clipped: Mono's Label and Button draw none when the line, taller in the fallback font of Thai
+    ''' text, exceeds the space they leave it.
+    ''' </summary>
+    Friend Module Caption
+        Sub Draw(g As Graphics, c As Control, align As TextFormatFlags)
+            Dim flags = align Or TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine Or TextFormatFlags.NoClipping Or TextFormatFlags.NoPrefix
+            If c.Enabled Then
+                TextRenderer.DrawText(g, c.Text, c.Font, c.ClientRectangle, c.ForeColor, flags)
+            Else
+                ControlPaint.DrawStringDisabled(g, c.Text, c.Font, c.BackColor, c.ClientRectangle, flags)
+            End If
+        End Sub
+    End Module
 
 End Namespace

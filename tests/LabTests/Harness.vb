@@ -9,6 +9,11 @@ Public Module Harness
     Private _server As Process
     Private _url As String
 
+    ''' <summary>An exception in a form's event handler fails the test, instead of waiting in Mono's error dialog.</summary>
+    Sub New()
+        AddHandler Application.ThreadException, Sub(s, e) Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(e.Exception).Throw()
+    End Sub
+
     ''' <summary>The stand-in's address; it is started once for the whole run.</summary>
     Public Function ServerUrl() As String
         If _url Is Nothing Then
@@ -99,9 +104,27 @@ Public Module Harness
         Loop While Now < until
     End Sub
 
-    ''' <summary>Sends a typed character to a control, as the keyboard does.</summary>
-    Public Sub Press(target As Control, key As Char)
-        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {New KeyPressEventArgs(key)})
+    ''' <summary>Presses a key (its xdotool name) on a control of a shown form, as a user at the keyboard does.</summary>
+    Public Sub Press(target As Control, key As String)
+        target.Focus()
+        Pump(100)
+        Xdo("key " & key)
+        Pump()
+    End Sub
+
+    ''' <summary>
+    ''' Clicks (or double-clicks) a grid cell with the mouse, as a user does. Each click is handled
+    ''' before the next, so that it lands on what the one before opened (a cell editor, say).
+    ''' </summary>
+    Public Sub ClickCell(grid As DataGridView, column As Integer, row As Integer, Optional clicks As Integer = 1)
+        Dim cell = grid.GetCellDisplayRectangle(column, row, False)
+        Dim point = grid.PointToScreen(New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2))
+        Xdo(String.Format("mousemove {0} {1}", point.X, point.Y))
+        For i = 1 To clicks
+            Xdo("click 1")
+            Pump(100)
+        Next
+        Pump()
     End Sub
 
     ''' <summary>Starts a built program under Mono as the README does.</summary>

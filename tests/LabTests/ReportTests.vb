@@ -105,16 +105,17 @@ Public Class ReportTests
     <Fact>
     Public Sub AncReportChainFillsTheGridDropsItsTableAndRunsAgain()
         Dim day As New Date(2011, 2, 10)
-        Dim lns = Send("nongbua", "000102", day, "076", "050", "071")
+        Dim lns = Send("nongbua", "000102", day, "076", "050", "071", "077")
         Result(lns(0), "ABO", "B")
         Result(lns(1), "HCT", "36")
         Result(lns(1), "MCV", "80")
         Result(lns(2), "Anti HIV", "Negative")
+        Result(lns(3), "RH", "Positive")
         Using main = SignIn("nongbua", "nb1234")
             Dim f = Open(Of frmexportanc)(main, main.รายงานผลANCToolStripMenuItem)
             For run = 1 To 2
                 Dim row = RowOf(Show(f, day), "hn", "000102")
-                Assert.Equal({"B", "36", "80", "Negative"}, {"ABO", "HCT", "MCV", "AntiHIV"}.Select(Function(c) CStr(row.Cells(c).Value)))
+                Assert.Equal({"B", "Positive", "36", "80", "Negative"}, {"ABO", "RH", "HCT", "MCV", "AntiHIV"}.Select(Function(c) CStr(row.Cells(c).Value)))
                 Assert.Equal("0", Sql("SELECT count(*) FROM sqlite_master WHERE name = 'report_anc'"))
             Next
             Exported(f, "anc", 0)

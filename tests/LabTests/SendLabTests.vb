@@ -10,7 +10,7 @@ Public Class SendLabTests
     ''' <summary>Types text in a box and presses Enter; returns the message boxes shown.</summary>
     Private Function Enter(box As Control, text As String) As List(Of String)
         box.Text = text
-        Return Boxes(Sub() Press(box, ChrW(13)))
+        Return Boxes(Sub() Press(box, "Return"))
     End Function
 
     Private Function Click(button As Button) As List(Of String)
@@ -19,7 +19,7 @@ Public Class SendLabTests
 
     ''' <summary>Double-clicks a row's first cell, as the user picks a test in the search grid.</summary>
     Private Sub Pick(grid As DataGridView, row As Integer)
-        GetType(DataGridView).GetMethod("OnCellContentDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(0, row)})
+        ClickCell(grid, 0, row, 2)
     End Sub
 
     ''' <summary>The first column of a grid's rows (at most n), comma-separated.</summary>
@@ -97,9 +97,9 @@ Public Class SendLabTests
             ' The same visit again shows its orders in the history; Escape asks, and only Yes clears.
             Assert.Empty(Enter(frm.txtSearchHn, "000101"))
             HistoryShows(frm.DataGridViewX2, vn)
-            Assert.Equal({"ต้องการยกเลิกใช่หรือไม่"}, Boxes(Sub() Press(frm, ChrW(27)), DialogResult.No))
+            Assert.Equal({"ต้องการยกเลิกใช่หรือไม่"}, Boxes(Sub() Press(frm, "Escape"), DialogResult.No))
             Assert.Equal("000101", frm.txtHn.Text)
-            Assert.Equal({"ต้องการยกเลิกใช่หรือไม่"}, Boxes(Sub() Press(frm, ChrW(27)), DialogResult.Yes))
+            Assert.Equal({"ต้องการยกเลิกใช่หรือไม่"}, Boxes(Sub() Press(frm, "Escape"), DialogResult.Yes))
             Assert.Equal("", frm.txtHn.Text & frm.txtSearchHn.Text)
             Assert.False(frm.DataGridViewX2.Visible)
         End Using
@@ -184,6 +184,8 @@ Public Class SendLabTests
             Dim vn = Visit(main, "000102")
             Dim frm = Open(Of frmSendLabStool)(main, main.สงLabStoolToolStripMenuItem)
             Assert.Empty(Enter(frm.txtSearchHn, "000102"))
+            Assert.Equal("300,301", Col0(frm.DataGridViewX3))
+            Pick(frm.DataGridViewX1, 1)
             Assert.Equal("300,301", Col0(frm.DataGridViewX3))
             Assert.Empty(Enter(frm.txtSearchLab, "occult"))
             Assert.Equal("301", Col0(frm.DataGridViewX3))

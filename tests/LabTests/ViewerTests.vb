@@ -2,26 +2,31 @@
 Public Class ViewerTests
 
     <Fact>
-    Public Sub ViewerListsOrdersAndShowsTheChosenOrdersResults()
+    Public Sub ViewerShowsTheResultsOfTheOrderClickedOrReachedByArrowKeys()
         UseServer()
-        Dim ln = Sql("INSERT INTO ovst(hn, vstdttm, pcucode) VALUES ('000105', '2026-01-05 09:00:00', '03716');" &
-                     "INSERT INTO lbbk(labcode, vn, hn, senddate) VALUES ('002', last_insert_rowid(), '000105', '2026-01-05');" &
-                     "SELECT last_insert_rowid()")
-        Sql("INSERT INTO labresult(ln, item, result) VALUES (@p0, 'HCT', '36')", ln)
+        Dim vn = Sql("INSERT INTO ovst(hn, vstdttm, pcucode) VALUES ('000105', '2026-01-05 09:00:00', '03716'); SELECT last_insert_rowid()")
+        Dim order = Function(code As String) Sql("INSERT INTO lbbk(labcode, vn, hn, senddate) VALUES (@p0, @p1, '000105', '2026-01-05'); SELECT last_insert_rowid()", code, vn)
+        Dim hct = order("002"), hba1c = order("225")
+        Sql("INSERT INTO labresult(ln, item, result) VALUES (@p0, 'HCT', '36'), (@p1, 'HbA1c', '6.1')", hct, hba1c)
         pcc.db.pHn = "000105"
         pcc.db.Connectserver()
         Using viewer As New pcc.frmShowLab
             viewer.Show()
-            Pump()
-            Dim row = viewer.DataGridViewX1.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = ln)
-            row.Selected = True
-            GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(viewer.DataGridViewX1, {New DataGridViewCellEventArgs(1, row.Index)})
-            Pump()
+            For i = 1 To 50
+                Pump(100)
+                If Form.ActiveForm Is viewer Then Exit For
+            Next
+            Dim grid = viewer.DataGridViewX1
+            Dim shown = Function() CStr(grid.SelectedRows(0).Cells(0).Value) & " " & CStr(viewer.DataGridViewX2.Rows(0).Cells(0).Value) & " " & CStr(viewer.DataGridViewX2.Rows(0).Cells(1).Value)
+            ' Newest first: HbA1c's row is just above HCT's.
+            ClickCell(grid, 1, grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = hct).Index)
             Assert.True(viewer.GroupPanel2.Visible)
-            Assert.Equal("HCT", viewer.DataGridViewX2.Rows(0).Cells(0).Value)
-            Assert.Equal("36", viewer.DataGridViewX2.Rows(0).Cells(1).Value)
-            Press(viewer, ChrW(27))
-            Pump()
+            Assert.Equal(hct & " HCT 36", shown())
+            Press(grid, "Up")
+            Assert.Equal(hba1c & " HbA1c 6.1", shown())
+            Press(grid, "Down")
+            Assert.Equal(hct & " HCT 36", shown())
+            Press(grid, "Escape")
             Assert.True(viewer.IsDisposed)
         End Using
     End Sub
