@@ -10,9 +10,6 @@ Public Class Form1
 
         Dim sourceFile As String = My.Application.Info.DirectoryPath
         Dim destinationFile As String = sourceFile & "\lablinkgate.exe"
-        If System.IO.File.Exists(destinationFile) = True Then
-            System.IO.File.Delete(destinationFile)
-        End If
 
 
         Dim fileURL As String = My.Settings.UpdateUrl
@@ -23,7 +20,13 @@ Public Class Form1
         Dim myFile As String = sourceFile
         Dim myDestinationFile As String = myFile & "\" & myFileName
         Try
-            My.Computer.Network.DownloadFile(fileURL, myDestinationFile)
+            ' The new program is downloaded beside the old one, which is replaced only once the
+            ' download has succeeded, so a failed update leaves the working program in place.
+            My.Computer.Network.DownloadFile(fileURL, myDestinationFile & ".new", "", "", False, 100000, True)
+            If System.IO.File.Exists(destinationFile) = True Then
+                System.IO.File.Delete(destinationFile)
+            End If
+            System.IO.File.Move(myDestinationFile & ".new", myDestinationFile)
 
             MsgBox("ปรับปรุงโปรแกรมสำเร็จ  ระบบจะปิดโปรแกรม กรุณาเข้าใช้งานใหม่", MsgBoxStyle.Information, "ผลการอัปเดต")
             End

@@ -26,16 +26,17 @@ Public Class Form1
         req.ContentType = "application/json"
         req.Headers.Add("Authorization", "Bearer " + jwt_token)
 
-        Dim resp As WebResponse = req.GetResponse()
-        Console.WriteLine(CType(resp, HttpWebResponse).StatusDescription)
-
-        Dim oReader As New StreamReader(resp.GetResponseStream())
-        Dim responseStr As String = oReader.ReadToEnd()
-
-        Dim dt As DataTable = TryCast(Newtonsoft.Json.JsonConvert.DeserializeObject(responseStr, GetType(DataTable)), DataTable)
-        ' Only the row reads are inside Try: an empty result or a missing column ends in the
-        ' message and a cleared screen.
         Try
+            Dim resp As WebResponse = req.GetResponse()
+            Console.WriteLine(CType(resp, HttpWebResponse).StatusDescription)
+
+            Dim oReader As New StreamReader(resp.GetResponseStream())
+            Dim responseStr As String = oReader.ReadToEnd()
+            resp.Close()
+
+            Dim dt As DataTable = TryCast(Newtonsoft.Json.JsonConvert.DeserializeObject(responseStr, GetType(DataTable)), DataTable)
+            ' A failed request, an empty result or a missing column ends in the message and a
+            ' cleared screen.
             txtHn.Text = dt.Rows(0)(1)
             ' Column 0 and column 3 are joined with no separator.
             txtTHFname.Text = dt.Rows(0)(0) & dt.Rows(0)(3)
@@ -241,6 +242,7 @@ Public Class Form1
         Dim reader As StreamReader = New StreamReader(response.GetResponseStream())
 
         Dim responseStr As String = reader.ReadToEnd()
+        response.Close()
 
         Dim reCard As String
 
@@ -255,8 +257,11 @@ Public Class Form1
             ' showVN must run first: it fills pvn, phn and the other fields that registerLabLink
             ' and SaveOday send.
             showVN(txtHn.Text, pDateTime)
-            registerLabLink()
-            SaveOday()
+            ' A visit that showVN could not read leaves pvn empty, and nothing is sent for it.
+            If pvn <> "" Then
+                registerLabLink()
+                SaveOday()
+            End If
             ClearData()
             txtSearchHn.Text = ""
             txtSearchHn.Focus()
@@ -323,6 +328,7 @@ Public Class Form1
 
         Catch ex As Exception
             MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหากรุณาลงทะเบียน", MsgBoxStyle.Critical, "ผลการค้นหา")
+            pvn = ""
             ClearData()
         End Try
 
@@ -408,6 +414,7 @@ Public Class Form1
         Dim reader As StreamReader = New StreamReader(response.GetResponseStream())
 
         Dim responseStr As String = reader.ReadToEnd()
+        response.Close()
 
     End Sub
 

@@ -22,6 +22,7 @@ Public Class frmExportData
         Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
         Dim reader As StreamReader = New StreamReader(response.GetResponseStream())
         Dim paramList As String = reader.ReadToEnd()
+        response.Close()
         ' The body must be a JSON array of objects with labname and labcode fields; labcode
         ' becomes the SelectedValue read in ButtonX1_Click.
         Dim dt = (CType(JsonConvert.DeserializeObject(paramList, (GetType(DataTable))), DataTable))
@@ -37,10 +38,15 @@ Public Class frmExportData
         _curCulture = CultureInfo.GetCultureInfo("en-US")
         Dim Ttime As String = Date.Now.ToString("yyyyMMddHHmmss")
         ' Example: lab "HCT" exported at 14:05:09 on 31 Jan 2020 gives
-        ' C:\ExportLab\HCT20200131140509.xlsx. The folder is not created here, and the timestamp
-        ' to the second keeps repeat exports apart.
+        ' C:\ExportLab\HCT20200131140509.xlsx. The folder is created when missing, and the
+        ' timestamp to the second keeps repeat exports apart.
         Dim PathFile As String = "C:\ExportLab\" & labname & Ttime & ".xlsx"
-        Dim excel As New Microsoft.Office.Interop.Excel.Application
+        Dim excel As Microsoft.Office.Interop.Excel.Application = Nothing
+        Try
+            excel = New Microsoft.Office.Interop.Excel.Application
+        Catch ex As Exception
+
+        End Try
         If excel Is Nothing Then
             MessageBox.Show("Excel is not Install.")
         Else
@@ -62,9 +68,16 @@ Public Class frmExportData
                     ws.Cells(I + 2, c + 1).Value = Me.DataGridViewX1.Item(c, I).Value
                 Next
             Next
-            wb.SaveAs(PathFile, System.Type.Missing, System.Type.Missing, System.Type.Missing, System.Type.Missing, System.Type.Missing, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlExclusive, System.Type.Missing, System.Type.Missing, System.Type.Missing, System.Type.Missing, System.Type.Missing)
-            wb.Close(System.Type.Missing, System.Type.Missing, System.Type.Missing)
-            excel.Quit()
+            Try
+                My.Computer.FileSystem.CreateDirectory("C:\ExportLab")
+                wb.SaveAs(PathFile, System.Type.Missing, System.Type.Missing, System.Type.Missing, System.Type.Missing, System.Type.Missing, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlExclusive, System.Type.Missing, System.Type.Missing, System.Type.Missing, System.Type.Missing, System.Type.Missing)
+            Catch ex As Exception
+                MsgBox("ส่งออกไม่สำเร็จ " & ex.Message, MsgBoxStyle.Critical, "ผลการส่งออก")
+                Exit Sub
+            Finally
+                wb.Close(System.Type.Missing, System.Type.Missing, System.Type.Missing)
+                excel.Quit()
+            End Try
             MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & PathFile, MsgBoxStyle.Information, "ผลการส่งออก")
         End If
     End Sub
@@ -131,16 +144,17 @@ Public Class frmExportData
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & jwt_token)
-        ' A non-success HTTP status throws here, outside the Try, and reaches the click handler.
-        Dim response As WebResponse = request.GetResponse()
-        Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
-        Dim reader As StreamReader = New StreamReader(response.GetResponseStream())
-        Dim paramList As String = reader.ReadToEnd()
         Try
+            ' A non-success HTTP status throws here, inside the Try.
+            Dim response As WebResponse = request.GetResponse()
+            Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
+            Dim reader As StreamReader = New StreamReader(response.GetResponseStream())
+            Dim paramList As String = reader.ReadToEnd()
+            response.Close()
             Dim dt = (CType(JsonConvert.DeserializeObject(paramList, (GetType(DataTable))), DataTable))
             ' The export button is shown only when rows came back, so ExportExcel never runs on an
-            ' empty grid. JSON that does not parse as a table is ignored and leaves grid and
-            ' button as they were.
+            ' empty grid. A failed request or JSON that does not parse as a table empties the grid,
+            ' hides the button and shows the error.
             If (dt.Rows.Count > 0) Then
                 DataGridViewX1.DataSource = dt
                 ButtonX2.Visible = True
@@ -149,7 +163,9 @@ Public Class frmExportData
                 ButtonX2.Visible = False
             End If
         Catch ex As Exception
-
+            DataGridViewX1.DataSource = Nothing
+            ButtonX2.Visible = False
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
         End Try
     End Sub
     Sub LoadLabFiles(ByVal labcode As String)

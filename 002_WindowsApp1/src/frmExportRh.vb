@@ -38,16 +38,16 @@ Public Class frmExportRh
         _Request.Method = "GET"
         _Request.ContentType = "application/json"
         _Request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
-        Dim _Response As WebResponse = _Request.GetResponse()
-        Console.WriteLine(CType(_Response, HttpWebResponse).StatusDescription)
-        Dim dataStream As Stream = _Response.GetResponseStream()
-        Dim reader As New StreamReader(dataStream)
-        Dim sResponseFromServer As String = reader.ReadToEnd()
-        ' TryCast yields Nothing when the body is JSON null; reading Rows then throws inside the
-        ' Try and is swallowed, leaving the grid as it was. Request or parse errors happen before
-        ' the Try and reach the caller.
-        Dim dtconv As DataTable = TryCast(JsonConvert.DeserializeObject(sResponseFromServer, GetType(DataTable)), DataTable)
         Try
+            Dim _Response As WebResponse = _Request.GetResponse()
+            Console.WriteLine(CType(_Response, HttpWebResponse).StatusDescription)
+            Dim dataStream As Stream = _Response.GetResponseStream()
+            Dim reader As New StreamReader(dataStream)
+            Dim sResponseFromServer As String = reader.ReadToEnd()
+            _Response.Close()
+            ' TryCast yields Nothing when the body is JSON null; reading Rows then throws. That, a
+            ' request error or a parse error empties the grid, hides export and shows the error.
+            Dim dtconv As DataTable = TryCast(JsonConvert.DeserializeObject(sResponseFromServer, GetType(DataTable)), DataTable)
             If dtconv.Rows.Count > 0 Then
                 DataGridViewX1.DataSource = dtconv
                 ' The export button appears only when rows were returned, so ExportExcel never
@@ -58,6 +58,9 @@ Public Class frmExportRh
                 ButtonX2.Visible = False
             End If
         Catch ex As Exception
+            DataGridViewX1.DataSource = Nothing
+            ButtonX2.Visible = False
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
         End Try
     End Sub
     Sub ShowPcuCode()
@@ -71,6 +74,7 @@ Public Class frmExportRh
         Dim dataStream As Stream = _Response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim sResponseFromServer As String = reader.ReadToEnd()
+        _Response.Close()
         Dim dtconv As DataTable = TryCast(JsonConvert.DeserializeObject(sResponseFromServer, GetType(DataTable)), DataTable)
         Try
             If dtconv.Rows.Count > 0 Then
@@ -95,9 +99,14 @@ Public Class frmExportRh
     Sub ExportExcel()
         _curCulture = System.Globalization.CultureInfo.GetCultureInfo("en-US")
         Dim pMakeDate As String = Date.Now.ToString("yyyyMMddHHmmss")
-        ' The folder is not created here. Two exports in the same second get the same name.
+        ' The folder is created when missing. Two exports in the same second get the same name.
         Dim fn As String = "C:\ExportLab\anc_rhtyping" & pMakeDate & ".xlsx"
-        Dim xcelapp As New Microsoft.Office.Interop.Excel.Application
+        Dim xcelapp As Microsoft.Office.Interop.Excel.Application = Nothing
+        Try
+            xcelapp = New Microsoft.Office.Interop.Excel.Application
+        Catch ex As Exception
+
+        End Try
         Dim xcelbook As Microsoft.Office.Interop.Excel.Workbook
         Dim xcelsheet As Microsoft.Office.Interop.Excel.Worksheet
         If xcelapp Is Nothing Then
@@ -123,9 +132,16 @@ Public Class frmExportRh
                 xcelsheet.Cells(rowNumber + 2, ColNumber + 1).Value = DataGridViewX1.Item(ColNumber, rowNumber).Value
             Next
         Next
-        xcelbook.SaveAs(fn, misval, misval, misval, misval, misval, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlNoChange, misval, misval, misval, misval, misval)
-        xcelbook.Close(misval, misval, misval)
-        xcelapp.Quit()
+        Try
+            My.Computer.FileSystem.CreateDirectory("C:\ExportLab")
+            xcelbook.SaveAs(fn, misval, misval, misval, misval, misval, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlNoChange, misval, misval, misval, misval, misval)
+        Catch ex As Exception
+            MsgBox("ส่งออกไม่สำเร็จ " & ex.Message, MsgBoxStyle.Critical, "ผลการส่งออก")
+            Exit Sub
+        Finally
+            xcelbook.Close(misval, misval, misval)
+            xcelapp.Quit()
+        End Try
         MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & fn, MsgBoxStyle.Information, "ผลการส่งออก")
     End Sub
 

@@ -25,18 +25,19 @@ Public Class frmListSend
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
-        ' An HTTP error status raises WebException here, before the Try block below.
-        Dim response As System.Net.WebResponse = request.GetResponse()
-        Console.WriteLine(CType(response, System.Net.HttpWebResponse).StatusDescription)
-        Dim dataStream As Stream = response.GetResponseStream()
-        Dim reader As New StreamReader(dataStream)
-        Dim responseFromServer As String = reader.ReadToEnd()
-        ' The JSON must be an array of objects. Column types are taken from the first object.
-        Dim dt2 As DataTable = JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable))
         Try
+            ' An HTTP error status raises WebException here, inside the Try block.
+            Dim response As System.Net.WebResponse = request.GetResponse()
+            Console.WriteLine(CType(response, System.Net.HttpWebResponse).StatusDescription)
+            Dim dataStream As Stream = response.GetResponseStream()
+            Dim reader As New StreamReader(dataStream)
+            Dim responseFromServer As String = reader.ReadToEnd()
+            response.Close()
+            ' The JSON must be an array of objects. Column types are taken from the first object.
+            Dim dt2 As DataTable = JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable))
             ' An empty result clears the grid and hides export, so export only runs when there are
-            ' rows. A JSON null gives Nothing and is swallowed by the Catch, which leaves the
-            ' previous grid.
+            ' rows. A failed request or a JSON null, which gives Nothing, does the same in the
+            ' Catch and shows the error.
             If dt2.Rows.Count > 0 Then
                 DataGridViewX1.DataSource = dt2
                 ButtonX2.Visible = True
@@ -45,7 +46,9 @@ Public Class frmListSend
                 ButtonX2.Visible = False
             End If
         Catch ex As Exception
-
+            DataGridViewX1.DataSource = Nothing
+            ButtonX2.Visible = False
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
         End Try
 
     End Sub
@@ -58,13 +61,14 @@ Public Class frmListSend
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
-        Dim response As System.Net.WebResponse = request.GetResponse()
-        Console.WriteLine(CType(response, System.Net.HttpWebResponse).StatusDescription)
-        Dim dataStream As Stream = response.GetResponseStream()
-        Dim reader As New StreamReader(dataStream)
-        Dim responseFromServer As String = reader.ReadToEnd()
-        Dim dt2 As DataTable = JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable))
         Try
+            Dim response As System.Net.WebResponse = request.GetResponse()
+            Console.WriteLine(CType(response, System.Net.HttpWebResponse).StatusDescription)
+            Dim dataStream As Stream = response.GetResponseStream()
+            Dim reader As New StreamReader(dataStream)
+            Dim responseFromServer As String = reader.ReadToEnd()
+            response.Close()
+            Dim dt2 As DataTable = JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable))
             If dt2.Rows.Count > 0 Then
                 DataGridViewX1.DataSource = dt2
                 ButtonX2.Visible = True
@@ -73,7 +77,9 @@ Public Class frmListSend
                 ButtonX2.Visible = False
             End If
         Catch ex As Exception
-
+            DataGridViewX1.DataSource = Nothing
+            ButtonX2.Visible = False
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
         End Try
 
     End Sub
@@ -92,7 +98,12 @@ Public Class frmListSend
         Dim Filename As String = DateTime.Now.ToString("yyyyMMddHHmmss")
         Dim path As String = "C:\ExportLab\listsend" & Filename & ".xlsx"
 
-        Dim oXL As New Microsoft.Office.Interop.Excel.ApplicationClass  'สร้าง Instance ของ Excel Application เพื่อเรียกใช้งาน
+        Dim oXL As Microsoft.Office.Interop.Excel.ApplicationClass = Nothing
+        Try
+            oXL = New Microsoft.Office.Interop.Excel.ApplicationClass  'สร้าง Instance ของ Excel Application เพื่อเรียกใช้งาน
+        Catch ex As Exception
+
+        End Try
 
         If oXL Is Nothing Then            'เช็กว่า ได้เรียกใช้งาน Excel ได้ไหม
             MessageBox.Show("Excel is not Install.")
@@ -120,9 +131,16 @@ Public Class frmListSend
             Next
             'เราจะใช้ตัวแรก โดยตัวที่ 2 คือ ค่า row ตัวที่ 3 ค่า คอลัมน์
 
-            Wb.SaveAs(path, missing, missing, missing, missing, missing, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlNoChange, missing, missing, missing, missing, missing)  'บันทึกไฟล์
-            Wb.Close(missing, missing, missing)    'ปิด Excel
-            oXL.Quit() 'ยกเลิกการเรียกใช้ Excel
+            Try
+                My.Computer.FileSystem.CreateDirectory("C:\ExportLab")
+                Wb.SaveAs(path, missing, missing, missing, missing, missing, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlNoChange, missing, missing, missing, missing, missing)  'บันทึกไฟล์
+            Catch ex As Exception
+                MsgBox("ส่งออกไม่สำเร็จ " & ex.Message, MsgBoxStyle.Critical, "ผลการส่งออก")
+                Exit Sub
+            Finally
+                Wb.Close(missing, missing, missing)    'ปิด Excel
+                oXL.Quit() 'ยกเลิกการเรียกใช้ Excel
+            End Try
             MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " + path, MsgBoxStyle.Information, "ผลการส่งออก")
 
         End If

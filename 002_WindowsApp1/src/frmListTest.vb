@@ -26,6 +26,7 @@ Public Class frmListTest
         Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
         Dim reader = New StreamReader(response.GetResponseStream())
         Dim cv = reader.ReadToEnd
+        response.Close()
         Dim convert_to_json = JsonConvert.DeserializeObject(cv, GetType(DataTable))
         Dim tb1 As DataTable
         tb1 = TryCast(convert_to_json, DataTable)
@@ -55,17 +56,19 @@ Public Class frmListTest
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
-        ' GetResponse throws WebException on an error status; it is outside the Try below.
-        Dim response = request.GetResponse()
-        Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
-        Dim reader = New StreamReader(response.GetResponseStream())
-        Dim cv = reader.ReadToEnd
-        Dim convert_to_json = JsonConvert.DeserializeObject(cv, GetType(DataTable))
-        Dim tb1 As DataTable
-        tb1 = TryCast(convert_to_json, DataTable)
         Try
+            ' GetResponse throws WebException on an error status; it is inside the Try.
+            Dim response = request.GetResponse()
+            Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
+            Dim reader = New StreamReader(response.GetResponseStream())
+            Dim cv = reader.ReadToEnd
+            response.Close()
+            Dim convert_to_json = JsonConvert.DeserializeObject(cv, GetType(DataTable))
+            Dim tb1 As DataTable
+            tb1 = TryCast(convert_to_json, DataTable)
             ' An empty result clears the grid and hides the export button, so export is offered
-            ' only when rows are loaded.
+            ' only when rows are loaded. A failed request or a null table does the same and shows
+            ' the error.
             If tb1.Rows.Count > 0 Then
                 DataGridViewX1.DataSource = tb1
                 ButtonX2.Visible = True
@@ -74,7 +77,9 @@ Public Class frmListTest
                 ButtonX2.Visible = False
             End If
         Catch ex As Exception
-
+            DataGridViewX1.DataSource = Nothing
+            ButtonX2.Visible = False
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
         End Try
     End Sub
     Private Sub ButtonX2_Click(sender As Object, e As EventArgs) Handles ButtonX2.Click
@@ -85,7 +90,12 @@ Public Class frmListTest
         ' The timestamp is to the second, so two exports in the same second share one path.
         Dim strDateNow As String = DateTime.Now.ToString("yyyyMMddHHmmss")
         Dim ex As String = "C:\ExportLab\TestAll" & strDateNow & ".xlsx"
-        Dim m_objExcel As Excel.Application = New Excel.ApplicationClass()
+        Dim m_objExcel As Excel.Application = Nothing
+        Try
+            m_objExcel = New Excel.ApplicationClass()
+        Catch err As Exception
+
+        End Try
         If m_objExcel Is Nothing Then
             MessageBox.Show("Excel is not Install.")
             Exit Sub
@@ -108,10 +118,17 @@ Public Class frmListTest
                 sheet.Cells(row + 2, col + 1).Value = DataGridViewX1(col, row).Value
             Next
         Next
-        ' Excel's SaveAs does not create C:\ExportLab; the folder must already exist.
-        workbooks.SaveAs(ex)
-        workbooks.Close()
-        m_objExcel.Quit()
+        ' Excel's SaveAs does not create C:\ExportLab, so the folder is created first.
+        Try
+            My.Computer.FileSystem.CreateDirectory("C:\ExportLab")
+            workbooks.SaveAs(ex)
+        Catch err As Exception
+            MsgBox("ส่งออกไม่สำเร็จ " & err.Message, MsgBoxStyle.Critical, "ผลการส่งออก")
+            Exit Sub
+        Finally
+            workbooks.Close()
+            m_objExcel.Quit()
+        End Try
         MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & ex, MsgBoxStyle.Information, "ผลการส่งออก")
     End Sub
 End Class

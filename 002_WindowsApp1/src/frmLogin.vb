@@ -125,6 +125,7 @@ Public Class frmLogin
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim reader As New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
         Dim datatable As DataTable = DirectCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
 
         Try
@@ -152,6 +153,7 @@ Public Class frmLogin
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim reader As New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
         Dim datatable As DataTable = DirectCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
 
         Try
@@ -172,17 +174,19 @@ Public Class frmLogin
         Dim directoryName As String = My.Application.Info.DirectoryPath
 
         Dim delpath As String = directoryName & "\lablinkgate.exe"
-        If System.IO.File.Exists(delpath) Then
-
-            System.IO.File.Delete(delpath)
-
-        End If
         Dim URL As String = "http://203.0.113.10:8210/scanchart/uploads/lablinkgate.exe"
         Dim FName As String = My.Computer.FileSystem.GetName(URL)
         Dim Local As String = directoryName
         Dim destPath As String = Local & "\" & FName
         Try
-            My.Computer.Network.DownloadFile(URL, destPath)
+            ' The old program is deleted only after the new one has downloaded beside it.
+            My.Computer.Network.DownloadFile(URL, destPath & ".new", "", "", False, 100000, True)
+            If System.IO.File.Exists(delpath) Then
+
+                System.IO.File.Delete(delpath)
+
+            End If
+            System.IO.File.Move(destPath & ".new", destPath)
             MsgBox("ปรับปรุงโปรแกรมสำเร็จ  ระบบจะปิดโปรแกรม กรุณาเข้าใช้งานใหม่", MsgBoxStyle.Critical, "ผลการอัปเดต")
         Catch ex As Exception
 

@@ -156,11 +156,7 @@ Public Class frmMain
         ' message instead.
         If Not db.pcu_code = "admin" Then
             MsgBox("เมนูนี้เฉพาะผู้ดูและระบบเท่านั้น", vbCritical, "ผิดพลาด")
-            Dim frm As Form
-            For Each frm In Me.MdiChildren
-                frm.Close()
-            Next
-
+            ' The open screens stay as they were.
             Dim frmdata As New frmListTest
             frmdata.MdiParent = Me
             frmdata.WindowState = FormWindowState.Maximized

@@ -26,17 +26,17 @@ Public Class frmSendLab
         valuerequest.ContentType = "application/json"
         valuerequest.Headers.Add("Authorization", "Bearer " + db.jwt_token)
         Dim getresponse As System.Net.WebResponse
-        getresponse = valuerequest.GetResponse()
-        Console.WriteLine(CType(getresponse, System.Net.HttpWebResponse).StatusDescription)
-        eresponse = New System.IO.StreamReader(getresponse.GetResponseStream())
-        resulttext = eresponse.ReadToEnd()
-        strData = TryCast(JsonConvert.DeserializeObject(resulttext, GetType(DataTable)), DataTable)
-
-        ' Anything that fails while reading the row ends in the not-found message and ClearData.
-        ' That covers an empty result with no Rows(0), a null table, or a cell that cannot convert
-        ' to String. The request above sits outside this Try, so network or HTTP errors reach the
-        ' caller instead.
+        ' Anything that fails here ends in the not-found message and ClearData: a network or HTTP
+        ' error, an empty result with no Rows(0), a null table, or a cell that cannot convert to
+        ' String.
         Try
+            getresponse = valuerequest.GetResponse()
+            Console.WriteLine(CType(getresponse, System.Net.HttpWebResponse).StatusDescription)
+            eresponse = New System.IO.StreamReader(getresponse.GetResponseStream())
+            resulttext = eresponse.ReadToEnd()
+            getresponse.Close()
+            strData = TryCast(JsonConvert.DeserializeObject(resulttext, GetType(DataTable)), DataTable)
+
             ' Cells are read by position, so the service's column order is part of the contract.
             txtHn.Text = strData.Rows(0).Item(1)
             ' Item 0 and item 3 are joined with no separator.
@@ -193,6 +193,7 @@ Public Class frmSendLab
         Console.WriteLine(CType(getresponse, System.Net.HttpWebResponse).StatusDescription)
         eresponse = New System.IO.StreamReader(getresponse.GetResponseStream())
         resulttext = eresponse.ReadToEnd()
+        getresponse.Close()
         strData = TryCast(JsonConvert.DeserializeObject(resulttext, GetType(DataTable)), DataTable)
 
         Try
@@ -245,6 +246,7 @@ Public Class frmSendLab
         Console.WriteLine(CType(getresponse, System.Net.HttpWebResponse).StatusDescription)
         eresponse = New System.IO.StreamReader(getresponse.GetResponseStream())
         resulttext = eresponse.ReadToEnd()
+        getresponse.Close()
         strData = TryCast(JsonConvert.DeserializeObject(resulttext, GetType(DataTable)), DataTable)
 
         Try
@@ -296,6 +298,7 @@ Public Class frmSendLab
         DataGridViewX2.DataSource = Nothing
         DataGridViewX2.Visible = False
         DataGridViewX3.DataSource = Nothing
+        DataGridViewX3.Columns.Clear()
         DataGridViewX3.Visible = False
         txtSearchHn.Text = ""
         txtSearchCid.Text = ""
@@ -359,6 +362,7 @@ Public Class frmSendLab
                 datastream = response.GetResponseStream()
                 Dim sendreader As New System.IO.StreamReader(response.GetResponseStream)
                 Dim responseFromServer As String = sendreader.ReadToEnd
+                response.Close()
                 sendlabResponse = Nothing
                 response = Nothing
                 datastream = Nothing
@@ -374,8 +378,9 @@ Public Class frmSendLab
             DataGridViewX1.Visible = False
             DataGridViewX2.DataSource = Nothing
             DataGridViewX2.Visible = False
-            ' The columns are removed rather than only unbinding the grid. Unbound rows from
-            ' manual picks go with them.
+            ' The grid is unbound from a routine table and its columns are removed. Unbound rows
+            ' from manual picks go with them.
+            DataGridViewX3.DataSource = Nothing
             DataGridViewX3.Columns.Clear()
             DataGridViewX3.Visible = False
             txtSearchCid.Text = ""
@@ -444,11 +449,13 @@ Public Class frmSendLab
         Console.WriteLine(CType(getresponse, System.Net.HttpWebResponse).StatusDescription)
         eresponse = New System.IO.StreamReader(getresponse.GetResponseStream())
         resulttext = eresponse.ReadToEnd()
+        getresponse.Close()
         strData = TryCast(JsonConvert.DeserializeObject(resulttext, GetType(DataTable)), DataTable)
 
         Try
             ' Zero rows, or a null table caught below, hides the history grid.
             If strData.Rows.Count = 1 Then
+                DataGridViewX2.Visible = True
                 DataGridViewX2.DataSource = strData
 
             ElseIf strData.Rows.Count > 1 Then
@@ -668,6 +675,7 @@ Public Class frmSendLab
                 DataGridViewX2.DataSource = Nothing
                 DataGridViewX2.Visible = False
                 DataGridViewX3.DataSource = Nothing
+                DataGridViewX3.Columns.Clear()
                 DataGridViewX3.Visible = False
                 txtSearchHn.Text = ""
                 txtSearchCid.Text = ""

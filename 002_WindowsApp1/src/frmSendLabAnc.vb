@@ -25,16 +25,15 @@ Public Class frmSendLabAnc
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & jwt_token)
-        Dim response As WebResponse = request.GetResponse
-        Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
-        Dim reader As New StreamReader(response.GetResponseStream())
-        Dim jsonResponse As String = reader.ReadToEnd()
-        Dim dt As DataTable
-        dt = JsonConvert.DeserializeObject(jsonResponse, GetType(DataTable))
-        ' Only reading the rows is guarded. An empty table (Rows(0) out of range), a DBNull cell
-        ' or a bad date all show the "not found, please register" box and clear the form. A failed
-        ' HTTP request throws before this point and is not caught here.
+        ' A failed HTTP request, an empty table (Rows(0) out of range), a DBNull cell or a bad
+        ' date all show the "not found, please register" box and clear the form.
         Try
+            Dim response As WebResponse = request.GetResponse
+            Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
+            Dim reader As New StreamReader(response.GetResponseStream())
+            Dim jsonResponse As String = reader.ReadToEnd()
+            Dim dt As DataTable
+            dt = JsonConvert.DeserializeObject(jsonResponse, GetType(DataTable))
             txtHn.Text = dt.Rows(0).Item(1)
             txtTHFname.Text = dt.Rows(0).Item(0) & dt.Rows(0).Item(3)
             txtTHLname.Text = dt.Rows(0).Item(4)
@@ -193,6 +192,7 @@ Public Class frmSendLabAnc
         Try
             ' Zero rows or an unreadable table hide the history grid.
             If dt.Rows.Count = 1 Then
+                DataGridViewX2.Visible = True
                 DataGridViewX2.DataSource = dt
             ElseIf dt.Rows.Count > 1 Then
                 DataGridViewX2.Visible = True
@@ -386,8 +386,9 @@ Public Class frmSendLabAnc
             DataGridViewX1.Visible = False
             DataGridViewX2.DataSource = Nothing
             DataGridViewX2.Visible = False
-            ' Columns.Clear also removes manually added rows, so the next patient starts with an
-            ' empty selection.
+            ' Unbinding drops a routine table, and Columns.Clear also removes manually added
+            ' rows, so the next patient starts with an empty selection.
+            DataGridViewX3.DataSource = Nothing
             DataGridViewX3.Columns.Clear()
             DataGridViewX3.Visible = False
             txtSearchCid.Text = ""
@@ -404,6 +405,7 @@ Public Class frmSendLabAnc
         DataGridViewX2.DataSource = Nothing
         DataGridViewX2.Visible = False
         DataGridViewX3.DataSource = Nothing
+        DataGridViewX3.Columns.Clear()
         DataGridViewX3.Visible = False
         txtSearchHn.Text = ""
         txtSearchHn.Focus()
@@ -609,6 +611,7 @@ Public Class frmSendLabAnc
                 DataGridViewX2.DataSource = Nothing
                 DataGridViewX2.Visible = False
                 DataGridViewX3.DataSource = Nothing
+                DataGridViewX3.Columns.Clear()
                 DataGridViewX3.Visible = False
 
                 txtSearchHn.Text = ""

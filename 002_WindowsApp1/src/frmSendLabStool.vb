@@ -40,17 +40,18 @@ Public Class frmSendLabStool
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & jwt_token)
-        Dim response As WebResponse = request.GetResponse()
-        Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
-        Dim reader As New StreamReader(response.GetResponseStream())
-        Dim sqlstatus As String = reader.ReadToEnd()
-        Dim dt As DataTable
-
-        dt = TryCast(JsonConvert.DeserializeObject(sqlstatus, GetType(DataTable)), DataTable)
-
-        ' No row or a null table throws here and falls into the not-found path. Only the reading
-        ' of the reply is inside this Try, not the web call.
+        ' A failed web call, no row or a null table throws inside this Try and falls into the
+        ' not-found path.
         Try
+            Dim response As WebResponse = request.GetResponse()
+            Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
+            Dim reader As New StreamReader(response.GetResponseStream())
+            Dim sqlstatus As String = reader.ReadToEnd()
+            response.Close()
+            Dim dt As DataTable
+
+            dt = TryCast(JsonConvert.DeserializeObject(sqlstatus, GetType(DataTable)), DataTable)
+
             ' The column positions follow the order of the service's reply. Changing that order
             ' moves the data into the wrong boxes.
             txtHn.Text = dt.Rows(0).Item(1)

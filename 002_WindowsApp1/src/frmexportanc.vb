@@ -25,6 +25,7 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
         inserttableanc(db.user_token, db.pcu_code)
     End Sub
 
@@ -49,6 +50,7 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetableabo()
 
@@ -67,6 +69,7 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablerh()
 
@@ -85,6 +88,7 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablehct()
 
@@ -103,6 +107,7 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablemcv()
 
@@ -121,6 +126,7 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablemch()
 
@@ -139,6 +145,7 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetabledcip()
 
@@ -157,6 +164,7 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablevdrl()
 
@@ -175,6 +183,7 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablehbsag()
 
@@ -193,6 +202,7 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub deletetableanc()
 
@@ -211,6 +221,7 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
 
     End Sub
 
@@ -218,13 +229,22 @@ Public Class frmexportanc
     ''' The whole report runs in one fixed chain: create the table, insert rows for the date range,
     ''' run each lab update, read the rows back, then delete the table. Each request uses
     ''' GetResponse, which throws on a non-success HTTP status, so a failed step stops the chain and
-    ''' the later steps, including the delete, do not run.
+    ''' the later steps do not run; the click handler then shows the error and drops the table.
     ''' </summary>
     Private Sub ButtonX1_Click(sender As Object, e As EventArgs) Handles ButtonX1.Click
         ' For non-admin users the combo box stays hidden with no data, so pPcucode is Nothing. It
         ' is read only on the admin path.
         pPcucode = ComboBoxEx1.SelectedValue
-        createtableanc("/createtableanc")
+        Try
+            createtableanc("/createtableanc")
+        Catch ex As Exception
+            ' A failed step stops the chain: its error is shown and the report table is dropped.
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
+            Try
+                deletetableanc()
+            Catch
+            End Try
+        End Try
     End Sub
     Public Sub inserttableanc(ByVal userid As String, pcucode As String)
 
@@ -274,6 +294,7 @@ Public Class frmexportanc
         Dim reader As StreamReader = New StreamReader(dataStream)
 
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
         ' These calls send no body. They all return before ShowAnc reads the rows, so the grid
         ' reflects every update in this list.
         updatetableabo()
@@ -315,13 +336,14 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
 
         Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
 
         Try
             ' If the response does not deserialize into a DataTable, dt is Nothing. Reading
-            ' dt.Rows then throws, the exception is swallowed, and the grid and export button keep
-            ' their previous state.
+            ' dt.Rows then throws, and the Catch empties the grid, hides export and shows the
+            ' error.
             If dt.Rows.Count > 0 Then
                 DataGridViewX1.DataSource = dt
                 ' The export button is shown only while the grid holds at least one row.
@@ -332,6 +354,9 @@ Public Class frmexportanc
             End If
 
         Catch ex As Exception
+            DataGridViewX1.DataSource = Nothing
+            ButtonX2.Visible = False
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
         End Try
     End Sub
     Public Sub ShowAncAdmin(ByVal strdate As String, stpdate As String)
@@ -351,6 +376,7 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
 
         Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
 
@@ -384,12 +410,16 @@ Public Class frmexportanc
 
         Dim strExportFile As String = "C:\ExportLab\anc" & curdate & ".xlsx"
 
-        Dim oExcel As Microsoft.Office.Interop.Excel.Application
+        Dim oExcel As Microsoft.Office.Interop.Excel.Application = Nothing
         Dim oBook As Microsoft.Office.Interop.Excel.Workbook
         Dim oSheet As Microsoft.Office.Interop.Excel.Worksheet
 
         'Start Excel and get Application object. 
-        oExcel = New Microsoft.Office.Interop.Excel.Application()
+        Try
+            oExcel = New Microsoft.Office.Interop.Excel.Application()
+        Catch ex As Exception
+
+        End Try
         If oExcel Is Nothing Then
             MessageBox.Show("Excel is not Install.")
             Exit Sub
@@ -419,13 +449,18 @@ Public Class frmexportanc
             Next
         Next
 
-        ' The workbook is closed and Excel quits only after a successful save. If SaveAs throws,
-        ' those steps are skipped.
-        oBook.SaveAs(strExportFile)
-        'Quit Excel and clean up.
-        oBook.Close()
-        oExcel.Quit()
-
+        ' The workbook is closed and Excel quits whether or not the save succeeds.
+        Try
+            My.Computer.FileSystem.CreateDirectory("C:\ExportLab")
+            oBook.SaveAs(strExportFile)
+        Catch ex As Exception
+            MsgBox("ส่งออกไม่สำเร็จ " & ex.Message, MsgBoxStyle.Critical, "ผลการส่งออก")
+            Exit Sub
+        Finally
+            'Quit Excel and clean up.
+            oBook.Close()
+            oExcel.Quit()
+        End Try
         MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & strExportFile, vbOKOnly + vbInformation, "ผลการส่งออก")
     End Sub
     Private Sub ButtonX2_Click(sender As Object, e As EventArgs) Handles ButtonX2.Click
@@ -447,6 +482,7 @@ Public Class frmexportanc
 
         Dim sr As StreamReader = New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
 
         Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
 

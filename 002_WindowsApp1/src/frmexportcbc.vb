@@ -30,17 +30,17 @@ Public Class frmexportcbc
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
-        ' GetResponse throws WebException on a non-success status. It is outside the Try, so it
-        ' reaches the click handler.
-        Dim response As WebResponse = request.GetResponse()
-        Console.WriteLine((DirectCast(response, HttpWebResponse)).StatusDescription)
-        Dim dataStream As Stream = response.GetResponseStream()
-        Dim reader As New StreamReader(dataStream)
-        Dim responseFromServer As String = reader.ReadToEnd()
-        ' If the body is JSON null, dt is Nothing. The exception from dt.Rows is swallowed below,
-        ' and the grid and export button keep their previous state.
-        Dim dt = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
         Try
+            ' GetResponse throws WebException on a non-success status. It is inside the Try.
+            Dim response As WebResponse = request.GetResponse()
+            Console.WriteLine((DirectCast(response, HttpWebResponse)).StatusDescription)
+            Dim dataStream As Stream = response.GetResponseStream()
+            Dim reader As New StreamReader(dataStream)
+            Dim responseFromServer As String = reader.ReadToEnd()
+            response.Close()
+            ' If the body is JSON null, dt is Nothing. That, like a failed request, empties the grid,
+            ' hides the export button and shows the error.
+            Dim dt = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
             If dt.Rows.Count > 0 Then
                 DataGridViewX1.DataSource = dt
                 ' Export is offered only when rows were loaded, so ExportExcel always runs with a
@@ -51,7 +51,9 @@ Public Class frmexportcbc
                 ButtonX2.Visible = False
             End If
         Catch ex As Exception
-
+            DataGridViewX1.DataSource = Nothing
+            ButtonX2.Visible = False
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
         End Try
     End Sub
     ''' <summary>
@@ -64,13 +66,14 @@ Public Class frmexportcbc
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
-        Dim response As WebResponse = request.GetResponse()
-        Console.WriteLine((DirectCast(response, HttpWebResponse)).StatusDescription)
-        Dim dataStream As Stream = response.GetResponseStream()
-        Dim reader As New StreamReader(dataStream)
-        Dim responseFromServer As String = reader.ReadToEnd()
-        Dim dt = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
         Try
+            Dim response As WebResponse = request.GetResponse()
+            Console.WriteLine((DirectCast(response, HttpWebResponse)).StatusDescription)
+            Dim dataStream As Stream = response.GetResponseStream()
+            Dim reader As New StreamReader(dataStream)
+            Dim responseFromServer As String = reader.ReadToEnd()
+            response.Close()
+            Dim dt = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
             If dt.Rows.Count > 0 Then
                 DataGridViewX1.DataSource = dt
                 ButtonX2.Visible = True
@@ -79,7 +82,9 @@ Public Class frmexportcbc
                 ButtonX2.Visible = False
             End If
         Catch ex As Exception
-
+            DataGridViewX1.DataSource = Nothing
+            ButtonX2.Visible = False
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
         End Try
     End Sub
 
@@ -104,6 +109,7 @@ Public Class frmexportcbc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
         Dim dt = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
         Try
             If dt.Rows.Count > 0 Then
@@ -126,9 +132,14 @@ Public Class frmexportcbc
         _curCulture = CultureInfo.GetCultureInfo("en-US")
         Dim pDate As String = DateTime.Now.ToString("yyyyMMddHHmmss")
         ' A 14-digit timestamp to the second. Two exports in the same second get the same name.
-        ' The folder is not created here.
+        ' The folder is created when missing.
         Dim pNamefile As String = "C:\ExportLab\CBC_PCC" & pDate & ".xlsx"
-        Dim excel As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.ApplicationClass()
+        Dim excel As Microsoft.Office.Interop.Excel.Application = Nothing
+        Try
+            excel = New Microsoft.Office.Interop.Excel.ApplicationClass()
+        Catch ex As Exception
+
+        End Try
         If excel Is Nothing Then
             MessageBox.Show("Excel is not Install.")
             Return
@@ -154,9 +165,16 @@ Public Class frmexportcbc
                 colIndex += 1
             End While
         Next
-        workBook.SaveAs(pNamefile, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlNoChange, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing)
-        workBook.Close(Type.Missing, Type.Missing, Type.Missing)
-        excel.Quit()
+        Try
+            My.Computer.FileSystem.CreateDirectory("C:\ExportLab")
+            workBook.SaveAs(pNamefile, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlNoChange, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing)
+        Catch ex As Exception
+            MsgBox("ส่งออกไม่สำเร็จ " & ex.Message, MsgBoxStyle.Critical, "ผลการส่งออก")
+            Exit Sub
+        Finally
+            workBook.Close(Type.Missing, Type.Missing, Type.Missing)
+            excel.Quit()
+        End Try
         MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & pNamefile, MsgBoxStyle.Information, "ผลการส่งออก")
     End Sub
 

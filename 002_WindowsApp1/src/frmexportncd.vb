@@ -20,6 +20,7 @@ Public Class frmexportncd
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
         Dim result_createTablencd As String = sr.ReadToEnd()
+        response_createTablencd.Close()
         inserttablencd(db.user_token, db.pcu_code)
 
     End Sub
@@ -37,6 +38,7 @@ Public Class frmexportncd
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
         Dim result_createTablencd As String = sr.ReadToEnd()
+        response_createTablencd.Close()
 
     End Sub
     Public Sub updatetabletg()
@@ -53,6 +55,7 @@ Public Class frmexportncd
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
         Dim result_createTablencd As String = sr.ReadToEnd()
+        response_createTablencd.Close()
 
     End Sub
     Public Sub updatetablelchol()
@@ -69,6 +72,7 @@ Public Class frmexportncd
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
         Dim result_createTablencd As String = sr.ReadToEnd()
+        response_createTablencd.Close()
 
     End Sub
     Public Sub updatetablehba1c()
@@ -85,6 +89,7 @@ Public Class frmexportncd
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
         Dim result_createTablencd As String = sr.ReadToEnd()
+        response_createTablencd.Close()
 
     End Sub
     Public Sub updatetablegfr()
@@ -101,6 +106,7 @@ Public Class frmexportncd
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
         Dim result_createTablencd As String = sr.ReadToEnd()
+        response_createTablencd.Close()
 
     End Sub
     Public Sub deletetablencd()
@@ -117,6 +123,7 @@ Public Class frmexportncd
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
         Dim result_createTablencd As String = sr.ReadToEnd()
+        response_createTablencd.Close()
     End Sub
     Public Sub inserttablencd(userid As String, pcucode As String)
         Dim u As String = db.f & "/inserttablencd"
@@ -145,12 +152,13 @@ Public Class frmexportncd
         dataStream.Close()
         ' The server calls run in a fixed order: insert into the table built by createtablencd,
         ' run the five updates, read the rows into the grid, then delete. Any exception along the
-        ' way stops the chain before deletetablencd runs.
+        ' way stops the chain, and the click handler shows it and runs deletetablencd.
         Dim response As WebResponse = req.GetResponse()
         Console.WriteLine((DirectCast(response, HttpWebResponse)).StatusDescription)
         dataStream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
         updatetablebun()
         updatetabletg()
         updatetablelchol()
@@ -182,11 +190,12 @@ Public Class frmexportncd
         Console.WriteLine((DirectCast(responseremedicine, HttpWebResponse)).StatusDescription)
         Dim srremedicine As New StreamReader(responseremedicine.GetResponseStream())
         Dim resultremedicine As String = srremedicine.ReadToEnd()
+        responseremedicine.Close()
 
         Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(resultremedicine, GetType(DataTable)), DataTable)
 
-        ' If the body is not a JSON table, dt is Nothing and the exception is swallowed, leaving
-        ' the grid and export button as they were.
+        ' If the body is not a JSON table, dt is Nothing; the Catch then empties the grid, hides
+        ' the export button and shows the error.
         Try
             If dt.Rows.Count > 0 Then
 
@@ -198,7 +207,9 @@ Public Class frmexportncd
                 ButtonX2.Visible = False
             End If
         Catch ex As Exception
-
+            DataGridViewX1.DataSource = Nothing
+            ButtonX2.Visible = False
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
         End Try
     End Sub
     Private Sub frmexportncd_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -216,7 +227,16 @@ Public Class frmexportncd
         ' when pcu_code is "admin".
         pPcucode = ComboBoxEx1.SelectedValue
         ' createtablencd starts the whole chain, ending in the delete inside inserttablencd.
-        createtablencd()
+        Try
+            createtablencd()
+        Catch ex As Exception
+            ' A failed step stops the chain: its error is shown and the report table is dropped.
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
+            Try
+                deletetablencd()
+            Catch
+            End Try
+        End Try
     End Sub
     Private _curCulture As CultureInfo
     Private Sub ButtonX2_Click(sender As Object, e As EventArgs) Handles ButtonX2.Click
@@ -226,17 +246,21 @@ Public Class frmexportncd
         _curCulture = CultureInfo.GetCultureInfo("en-US")
         ' The second-resolution timestamp names the file, e.g.
         ' C:\ExportLab\ncd20200131143005.xlsx. Two exports in the same second get the same name,
-        ' and the folder must already exist.
+        ' and the folder is created when missing.
         Dim datestart As String = Date.Now.ToString("yyyyMMddHHmmss")
         Dim _Description As String = "C:\ExportLab\ncd" & datestart & ".xlsx"
 
-        Dim excelApp As Excel.Application
+        Dim excelApp As Excel.Application = Nothing
         Dim workBoot As Excel.Workbook
         Dim workSheet As Excel.Worksheet
         Dim misValue As Object
 
 
-        excelApp = New Excel.Application
+        Try
+            excelApp = New Excel.Application
+        Catch ex As Exception
+
+        End Try
         If excelApp Is Nothing Then
             MessageBox.Show("Excel is not Install.")
             Exit Sub
@@ -264,9 +288,16 @@ Public Class frmexportncd
 
         Next
 
-        workBoot.SaveAs(_Description)
-        workBoot.Close()
-        excelApp.Quit()
+        Try
+            My.Computer.FileSystem.CreateDirectory("C:\ExportLab")
+            workBoot.SaveAs(_Description)
+        Catch ex As Exception
+            MsgBox("ส่งออกไม่สำเร็จ " & ex.Message, MsgBoxStyle.Critical, "ผลการส่งออก")
+            Exit Sub
+        Finally
+            workBoot.Close()
+            excelApp.Quit()
+        End Try
         MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & _Description, +vbInformation, "ผลการส่งออก")
     End Sub
     Public Sub ShowPcuCode()
@@ -279,6 +310,7 @@ Public Class frmexportncd
         Console.WriteLine((DirectCast(responsepcucode, HttpWebResponse)).StatusDescription)
         Dim srpcucode As New StreamReader(responsepcucode.GetResponseStream())
         Dim resultpcucode As String = srpcucode.ReadToEnd()
+        responsepcucode.Close()
 
         Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(resultpcucode, GetType(DataTable)), DataTable)
 

@@ -24,6 +24,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
         inserttablepcc(user_token, pcu_code)
     End Sub
     Public Sub inserttablepcc(userid As String, pcucode As String)
@@ -58,9 +59,10 @@ Public Class frmexportpcc
         dataStream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
         ' These calls run only after the insert POST has returned, and before ShowPcc reads the
-        ' result. Each call blocks, and any exception stops the chain here, so deletetablepcc is
-        ' reached only when every earlier request succeeds.
+        ' result. Each call blocks, and any exception stops the chain here; the click handler then
+        ' shows it and runs deletetablepcc.
         updatetablecr()
         updatetablehchol()
         updatetablelchol()
@@ -101,6 +103,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablek()
         Dim url As String = f + "/updatetablek"
@@ -113,6 +116,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablena()
         Dim url As String = f + "/updatetablena"
@@ -125,6 +129,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablecl()
         Dim url As String = f + "/updatetablecl"
@@ -137,6 +142,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetableco2()
         Dim url As String = f + "/updatetableco2"
@@ -149,6 +155,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablefbs()
         Dim url As String = f + "/updatetablefbs"
@@ -161,6 +168,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetableuric()
         Dim url As String = f + "/updatetableuric"
@@ -173,6 +181,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablehba1cpcc()
         Dim url As String = f + "/updatetablehba1cpcc"
@@ -185,6 +194,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetabletgpcc()
         Dim url As String = f + "/updatetabletgpcc"
@@ -197,6 +207,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablecr()
         Dim url As String = f + "/updatetablecr"
@@ -209,6 +220,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablehchol()
         Dim url As String = f + "/updatetablehchol"
@@ -221,6 +233,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetablelchol()
         Dim url As String = f + "/updatetablelchol"
@@ -233,6 +246,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub updatetabletchol()
         Dim url As String = f + "/updatetabletchol"
@@ -245,6 +259,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub ShowPcc(strdate As String, stpdate As String, userid As String, pcucode As String)
         Dim url As String = f + strdate + stpdate + userid + pcucode
@@ -257,9 +272,10 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
         ' TryCast gives Nothing when the payload is not a table, and then dt.Rows throws inside
-        ' the Try, so the grid keeps its old contents. A malformed JSON body throws from
-        ' DeserializeObject, which sits outside the Try, so that error reaches the caller.
+        ' the Try, whose Catch empties the grid and shows the error. A malformed JSON body throws
+        ' from DeserializeObject, which sits outside the Try, so that error reaches the caller.
         Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServe, GetType(DataTable)), DataTable)
         Try
             ' The export button is shown only while the grid holds rows. An empty result clears
@@ -272,7 +288,9 @@ Public Class frmexportpcc
                 ButtonX2.Visible = False
             End If
         Catch ex As Exception
-
+            DataGridViewX1.DataSource = Nothing
+            ButtonX2.Visible = False
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
         End Try
     End Sub
     Public Sub deletetablepcc()
@@ -286,6 +304,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
     End Sub
     Private Sub frmexportpcc_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         _curCulture = CultureInfo.GetCultureInfo("en-US")
@@ -303,7 +322,16 @@ Public Class frmexportpcc
         ' For non-admin users the combo is never bound, so this stores Nothing. pPcucode is only
         ' read in the admin branches.
         pPcucode = ComboBoxEx1.SelectedValue
-        createtablepcc()
+        Try
+            createtablepcc()
+        Catch ex As Exception
+            ' A failed step stops the chain: its error is shown and the report table is dropped.
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
+            Try
+                deletetablepcc()
+            Catch
+            End Try
+        End Try
     End Sub
     Public Sub ShowPcuCode()
         Dim url As String = f + "/loadpcucode"
@@ -316,6 +344,7 @@ Public Class frmexportpcc
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServe As String = reader.ReadToEnd()
+        response.Close()
         Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServe, GetType(DataTable)), DataTable)
         Try
             ' An empty unit list hides the combo, so pPcucode stays Nothing. A Nothing table
@@ -340,9 +369,14 @@ Public Class frmexportpcc
         ' The name is stamped to the second with 14 digits. Two exports within the same second get
         ' the same file name.
         Dim z As String = DateTime.Now().ToString("yyyyMMddHHmmss")
-        ' The folder is not created here, so it must already exist for SaveAs to succeed.
+        ' The folder is created when missing, before SaveAs.
         Dim mslfilename = "C:\ExportLab\" & "PCC" + z + ".xlsx"
-        Dim app = New Microsoft.Office.Interop.Excel.Application()
+        Dim app As Microsoft.Office.Interop.Excel.Application = Nothing
+        Try
+            app = New Microsoft.Office.Interop.Excel.Application()
+        Catch ex As Exception
+
+        End Try
         Dim book As Microsoft.Office.Interop.Excel.Workbook = Nothing
         Dim sheet As Microsoft.Office.Interop.Excel.Worksheet
         Dim [Optional] As Object
@@ -377,11 +411,18 @@ Public Class frmexportpcc
         Next
         ' xlNoChange keeps the workbook's access mode, and the Missing values leave the other
         ' SaveAs options at their defaults.
-        book.SaveAs(mslfilename, Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlNoChange, Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value)
-        ' The workbook is closed after saving so that Quit does not stop on an unsaved-changes
-        ' prompt.
-        book.Close()
-        app.Quit()
+        Try
+            My.Computer.FileSystem.CreateDirectory("C:\ExportLab")
+            book.SaveAs(mslfilename, Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlNoChange, Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value)
+        Catch ex As Exception
+            MsgBox("ส่งออกไม่สำเร็จ " & ex.Message, MsgBoxStyle.Critical, "ผลการส่งออก")
+            Exit Sub
+        Finally
+            ' The workbook is closed after saving so that Quit does not stop on an unsaved-changes
+            ' prompt.
+            book.Close()
+            app.Quit()
+        End Try
         MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & mslfilename, MsgBoxStyle.Information, "ผลการส่งออก")
     End Sub
 

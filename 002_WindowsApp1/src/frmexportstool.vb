@@ -30,6 +30,7 @@ Public Class frmexportstool
         Dim reader As New StreamReader(dataStream)
 
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
 
         ' The session's own user and unit are passed here. The admin check inside uses this
         ' pcucode argument.
@@ -83,6 +84,7 @@ Public Class frmexportstool
         Dim reader As New StreamReader(dataStream)
 
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
         ' The server steps run in a fixed order: create, insert, update, show, delete. The grid is
         ' read only after the update has run.
         updatetablestool()
@@ -119,6 +121,7 @@ Public Class frmexportstool
 
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
     End Sub
 
     Sub deletetablestool()
@@ -138,6 +141,7 @@ Public Class frmexportstool
 
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
     End Sub
 
     ''' <summary>
@@ -161,8 +165,9 @@ Public Class frmexportstool
 
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
         ' The body must be a JSON array of objects. If it is null JSON, the Rows access below
-        ' throws inside the Try, and the grid keeps its previous contents.
+        ' throws inside the Try, and the Catch empties the grid and shows the error.
         Dim dataTable As DataTable = JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable))
 
         Try
@@ -178,7 +183,9 @@ Public Class frmexportstool
             End If
 
         Catch ex As Exception
-
+            DataGridViewX1.DataSource = Nothing
+            ButtonX2.Visible = False
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
         End Try
 
     End Sub
@@ -213,6 +220,7 @@ Public Class frmexportstool
 
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
         Dim dataTable As DataTable = JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable))
 
         Try
@@ -247,10 +255,15 @@ Public Class frmexportstool
         ' The name is stamped to the second, so two exports in the same second get the same file
         ' name.
         Dim names = Date.Now.ToString("yyyyMMddHHmmss")
-        ' The folder is not created here and must already exist.
+        ' The folder is created when missing.
         Dim linkfilename As String = "C:\ExportLab\stool" & names & ".xlsx"
 
-        Dim xla As New Excel.Application() ' สร้าง Object เอาไว้เรียกใช้งาน Excel:
+        Dim xla As Excel.Application = Nothing
+        Try
+            xla = New Excel.Application() ' สร้าง Object เอาไว้เรียกใช้งาน Excel:
+        Catch ex As Exception
+
+        End Try
 
         If xla Is Nothing Then
             MessageBox.Show("Excel is not Install.")
@@ -291,15 +304,20 @@ Public Class frmexportstool
         '//--------------//
 
         '//**---บันทึกไฟล์ใหม่ +++
-        xlWb.SaveAs(linkfilename, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value, Excel.XlSaveAsAccessMode.xlNoChange, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value)
-        '//------------------//
-
-        '//**---ปิดการใช้งาน Excel---**//
-        xlWb.Close(System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value)
-        ' Quit runs after the workbook is closed, so the saved file is left behind.
-        xla.Quit()
-        '//-----------------------//
-
+        Try
+            My.Computer.FileSystem.CreateDirectory("C:\ExportLab")
+            xlWb.SaveAs(linkfilename, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value, Excel.XlSaveAsAccessMode.xlNoChange, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value)
+            '//------------------//
+        Catch ex As Exception
+            MsgBox("ส่งออกไม่สำเร็จ " & ex.Message, MsgBoxStyle.Critical, "ผลการส่งออก")
+            Exit Sub
+        Finally
+            '//**---ปิดการใช้งาน Excel---**//
+            xlWb.Close(System.Reflection.Missing.Value, System.Reflection.Missing.Value, System.Reflection.Missing.Value)
+            ' Quit runs after the workbook is closed, so the saved file is left behind.
+            xla.Quit()
+            '//-----------------------//
+        End Try
         MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & linkfilename, MsgBoxStyle.Information, "ผลการส่งออก")
 
 
@@ -310,7 +328,16 @@ Public Class frmexportstool
         ' SelectedValue is Nothing when the combo has no DataSource, as for non-admin users. The
         ' non-admin path never uses pPcucode.
         pPcucode = ComboBoxEx1.SelectedValue
-        createtablestool("/createtablestool")
+        Try
+            createtablestool("/createtablestool")
+        Catch ex As Exception
+            ' A failed step stops the chain: its error is shown and the report table is dropped.
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ผิดพลาด")
+            Try
+                deletetablestool()
+            Catch
+            End Try
+        End Try
 
     End Sub
 End Class

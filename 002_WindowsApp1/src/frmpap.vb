@@ -44,20 +44,20 @@ Public Class frmpap
 
 
         httpreq.Headers.Add("Authorization", "Bearer " & jwt_token)
-        ' GetResponse throws WebException on an HTTP error. This call sits before the Try, so such
-        ' errors are not turned into the not-found message.
-        Dim httpxx = httpreq.GetResponse()
-        Console.WriteLine(CType(httpxx, HttpWebResponse).StatusDescription)
-        Dim sr = New StreamReader(httpxx.GetResponseStream())
-        Dim responseText = sr.ReadToEnd()
-        ' The body must be a JSON array of flat objects to become a DataTable.
-        Dim viruses = JsonConvert.DeserializeObject(responseText, GetType(DataTable))
-        Dim dt As DataTable = TryCast(viruses, DataTable)
-
-
-        ' Columns are read by position, so the service's column order is a contract. No rows, a
-        ' null table or a DBNull value all fall into the not-found message.
         Try
+            ' GetResponse throws WebException on an HTTP error. This call sits inside the Try, so
+            ' such errors are turned into the not-found message too.
+            Dim httpxx = httpreq.GetResponse()
+            Console.WriteLine(CType(httpxx, HttpWebResponse).StatusDescription)
+            Dim sr = New StreamReader(httpxx.GetResponseStream())
+            Dim responseText = sr.ReadToEnd()
+            ' The body must be a JSON array of flat objects to become a DataTable.
+            Dim viruses = JsonConvert.DeserializeObject(responseText, GetType(DataTable))
+            Dim dt As DataTable = TryCast(viruses, DataTable)
+
+
+            ' Columns are read by position, so the service's column order is a contract. No rows, a
+            ' null table or a DBNull value all fall into the not-found message.
             txtHn.Text = dt.Rows(0).Item(1)
             ' Columns 0 and 3 are joined with no separator.
             txtTHFname.Text = dt.Rows(0).Item(0) & dt.Rows(0).Item(3)
@@ -128,9 +128,9 @@ Public Class frmpap
 
 
         Try
-            ' A single row keeps the grid's current visibility. Only more than one row forces it
-            ' visible.
+            ' One row or more shows the history grid.
             If dt.Rows.Count = 1 Then
+                DataGridViewX2.Visible = True
                 DataGridViewX2.DataSource = dt
             ElseIf dt.Rows.Count > 1 Then
                 DataGridViewX2.Visible = True
@@ -332,6 +332,7 @@ Public Class frmpap
             newStream = httpxx.GetResponseStream()
             Dim sr1 = New StreamReader(httpxx.GetResponseStream())
             Dim responseText = sr1.ReadToEnd()
+            httpxx.Close()
             httpreq = Nothing
             httpxx = Nothing
             newStream = Nothing

@@ -44,21 +44,22 @@ Public Class frmpcc
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
 
-        ' GetResponse throws on network or HTTP errors. This call is outside the Try below, so
-        ' such errors leave this method instead of showing the not-found message.
-        Dim response As System.Net.WebResponse = request.GetResponse()
-        Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
-        Dim reader As New StreamReader(response.GetResponseStream())
-        Dim responseFromServer As String = reader.ReadToEnd()
-
-        Dim data_call_pic As DataTable
-        ' TryCast gives Nothing when the reply is not a table. Reading Nothing, or Rows(0) of an
-        ' empty table, throws inside the Try, which shows the not-found message and runs
-        ' ClearData.
-        data_call_pic = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
-
-
         Try
+            ' GetResponse throws on network or HTTP errors. This call is inside the Try, so such
+            ' errors show the not-found message too.
+            Dim response As System.Net.WebResponse = request.GetResponse()
+            Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
+            Dim reader As New StreamReader(response.GetResponseStream())
+            Dim responseFromServer As String = reader.ReadToEnd()
+            response.Close()
+
+            Dim data_call_pic As DataTable
+            ' TryCast gives Nothing when the reply is not a table. Reading Nothing, or Rows(0) of an
+            ' empty table, throws inside the Try, which shows the not-found message and runs
+            ' ClearData.
+            data_call_pic = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
+
+
 
             ' Columns are read by position, so the service must keep its column order. The
             ' trailing comments name each column.
@@ -123,12 +124,13 @@ Public Class frmpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim reader As New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
 
         Dim data_call_pic As DataTable
         data_call_pic = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
         Try
             If data_call_pic.Rows.Count = 1 Then
-
+                DataGridViewX2.Visible = True
                 DataGridViewX2.DataSource = data_call_pic
             ElseIf data_call_pic.Rows.Count > 1 Then
                 DataGridViewX2.Visible = True
@@ -213,6 +215,7 @@ Public Class frmpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim reader As New StreamReader(response.GetResponseStream())
         Dim responseFromServer As String = reader.ReadToEnd()
+        response.Close()
 
         Dim data_call_pic As DataTable
         data_call_pic = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
@@ -338,6 +341,7 @@ Public Class frmpcc
             Dim reader As New StreamReader(response.GetResponseStream())
             ' Read the content.
             Dim responseFromServer As String = reader.ReadToEnd()
+            response.Close()
 
             request = Nothing
             response = Nothing

@@ -29,15 +29,16 @@ Public Class frmShowLab
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
 
-        Dim response As WebResponse = request.GetResponse()
-        Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
-        Dim dataStream As Stream = response.GetResponseStream()
-        Dim reader As New StreamReader(dataStream)
-        Dim responseFromServer As String = reader.ReadToEnd()
-        ' Column order in the table follows the field order of the JSON objects, so the
-        ' index-based headers and widths below depend on that order.
-        Dim data As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
         Try
+            Dim response As WebResponse = request.GetResponse()
+            Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
+            Dim dataStream As Stream = response.GetResponseStream()
+            Dim reader As New StreamReader(dataStream)
+            Dim responseFromServer As String = reader.ReadToEnd()
+            response.Close()
+            ' Column order in the table follows the field order of the JSON objects, so the
+            ' index-based headers and widths below depend on that order.
+            Dim data As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
             If data.Rows.Count > 0 Then
                 GroupPanel1.Visible = True
                 Me.pLn = data.Rows(0).Item(0).ToString
@@ -48,9 +49,9 @@ Public Class frmShowLab
                     .Columns(0).HeaderText = "LN"
                     .Columns(1).HeaderText = "วันที่"
                     .Columns(2).HeaderText = "ชื่อ Test"
-                    ' Column 0 holds the LN and is kept in the grid at zero width, because the
+                    ' Column 0 holds the LN and is kept in the grid, hidden, because the
                     ' selection handlers read the LN from cell 0 of the selected row.
-                    .Columns(0).Width = "0"
+                    .Columns(0).Visible = False
                     .Columns(1).Width = "130"
                     .Columns(2).Width = "280"
 
@@ -104,13 +105,14 @@ Public Class frmShowLab
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
 
-        Dim response As WebResponse = request.GetResponse()
-        Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
-        Dim dataStream As Stream = response.GetResponseStream()
-        Dim reader As New StreamReader(dataStream)
-        Dim responseFromServer As String = reader.ReadToEnd()
-        Dim data As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
         Try
+            Dim response As WebResponse = request.GetResponse()
+            Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
+            Dim dataStream As Stream = response.GetResponseStream()
+            Dim reader As New StreamReader(dataStream)
+            Dim responseFromServer As String = reader.ReadToEnd()
+            response.Close()
+            Dim data As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
             If data.Rows.Count > 0 Then
                 GroupPanel1.Visible = True
                 Me.pLn = data.Rows(0).Item(0).ToString

@@ -59,11 +59,12 @@ Public Class ReportTests
     End Function
 
     ''' <summary>
-    ''' Presses Export and reads the .xlsx it reports: row 1 holds the grid's column names and
-    ''' row row + 2 the grid row's values (numbers as Excel keeps them); the file is removed after.
+    ''' Presses Export, with no export folder yet, and reads the .xlsx it reports: row 1 holds the
+    ''' grid's column names and row row + 2 the grid row's values (numbers as Excel keeps them);
+    ''' the file is removed after.
     ''' </summary>
     Private Shared Sub Exported(f As Form, name As String, row As Integer)
-        Directory.CreateDirectory("C:/ExportLab")
+        If Directory.Exists("C:/ExportLab") Then Directory.Delete("C:/ExportLab", True)
         Dim grid = Find(Of DataGridView)(f, "DataGridViewX1")
         Dim msg = Assert.Single(Boxes(Sub() Find(Of Button)(f, "ButtonX2").PerformClick()))
         Assert.Matches("^ส่งออกสำเร็จ จัดเก็บไฟล์ที่ C:\\ExportLab\\" & name & "\d{14}\.xlsx$", msg)
@@ -132,6 +133,14 @@ Public Class ReportTests
             Dim grid = Show(f, day)
             Assert.Equal({ln}, Col(grid, "ln"))
             Assert.Equal("Positive", grid.Rows(0).Cells("result").Value)
+            ' A file where the export folder should be: the export fails with its message.
+            If Directory.Exists("C:/ExportLab") Then Directory.Delete("C:/ExportLab", True)
+            File.WriteAllText("C:/ExportLab", "")
+            Try
+                Assert.StartsWith("ส่งออกไม่สำเร็จ ", Assert.Single(Boxes(Sub() f.ButtonX2.PerformClick())))
+            Finally
+                File.Delete("C:/ExportLab")
+            End Try
             Exported(f, "anc_rhtyping", 0)
         End Using
     End Sub
@@ -188,9 +197,10 @@ Public Class ReportTests
         Send("nongbua", "000101", day, "222", "225")
         Send("khoksung", "000104", day, "222")
         Using main = SignIn("nongbua", "nb1234")
+            Dim listSend = Open(Of frmListSend)(main, main.รายงานการสงตรวจToolStripMenuItem)
             Assert.Equal({"เมนูนี้เฉพาะผู้ดูและระบบเท่านั้น"}, Boxes(Sub() main.รายงานการสงตรวจแยกTestToolStripMenuItem.PerformClick()))
             Pump()
-            Assert.Empty(main.MdiChildren.OfType(Of frmListTest))
+            Assert.Same(listSend, main.MdiChildren.Single())
         End Using
         Using main = SignIn("admin", "admin123")
             Dim f = Open(Of frmListTest)(main, main.รายงานการสงตรวจแยกTestToolStripMenuItem)
@@ -198,6 +208,28 @@ Public Class ReportTests
             Assert.Equal({"222", "225"}, Col(grid, "labcode"))
             Assert.Equal({"2", "1"}, Col(grid, "total"))
             Exported(f, "TestAll", 0)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReportsShowTheErrorWhenTheServerIsDown()
+        Dim shown = Sub(main As frmMain, item As ToolStripMenuItem)
+                        Dim f = Open(Of Form)(main, item)
+                        db.f = "http://localhost:1"
+                        Try
+                            Assert.Single(Boxes(Sub() Find(Of Button)(f, "ButtonX1").PerformClick()))
+                            Assert.False(Find(Of Button)(f, "ButtonX2").Visible)
+                        Finally
+                            db.Connectserver()
+                        End Try
+                    End Sub
+        Using main = SignIn("nongbua", "nb1234")
+            shown(main, main.รายงานการสงตรวจToolStripMenuItem)
+        End Using
+        Using main = SignIn("admin", "admin123")
+            For Each item In {main.รายงานผลCBCToolStripMenuItem, main.รายงานการสงตรวจแยกTestToolStripMenuItem, main.รายงานผลANCToolStripMenuItem}
+                shown(main, item)
+            Next
         End Using
     End Sub
 

@@ -3,8 +3,19 @@ Public Class SendLabTests
     Private Const DM = "001,225,222,010,011,036,038,037,039", HT = "222,010,011,042,036,038,037,039,040"
     Private Const Anc1 = "002,229,126,076,077,070,061,071", Anc2 = "002,061,071", Husband = "229,126,076,077,070,061,071"
 
+    Private Shared lastHn As Integer = 200
+
     Private Function SignInUnit() As frmMain
         Return SignIn("nongbua", "nb1234")
+    End Function
+
+    ''' <summary>A new patient (HN 000201, 000202, ...), so that the unit's order history holds this test's orders alone.</summary>
+    Private Function NewPatient(male As String) As String
+        lastHn += 1
+        Dim hn = lastHn.ToString("000000")
+        Sql("INSERT INTO patient(hn, cid, pname, fname, lname, pttype, male, brthdate) VALUES (@p0, @p1, @p2, 'ทดสอบ', 'ใหม่', '12', @p3, '1990-01-01')",
+            hn, "3" & hn & "000000", If(male = "1", "นาย", "นาง"), male)
+        Return hn
     End Function
 
     ''' <summary>Types text in a box and presses Enter; returns the message boxes shown.</summary>
@@ -134,25 +145,64 @@ Public Class SendLabTests
             Assert.Equal(HT, Orders(vn))
             Assert.Empty(Enter(frm.txtSearchCid, "3410100555552"))
             HistoryShows(frm.DataGridViewX2, vn)
+            ' After a routine was sent, a test picked by hand starts a list of its own.
+            Enter(frm.TextBoxX4, "55")
+            Enter(frm.TextBoxX5, "158")
+            Enter(frm.txtSearchLab, "fbs")
+            Pick(frm.DataGridViewX1, 0)
+            Assert.Equal("001", Col0(frm.DataGridViewX3))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NcdCancelDropsThePickedTestsAndASingleOrderShowsInTheHistory()
+        Using main = SignInUnit()
+            Dim hn = NewPatient("1")
+            Dim vn = Visit(main, hn)
+            Dim frm = Open(Of frmSendLab)(main, main.สงLabToolStripMenuItem)
+            Dim pickFor = Sub(search As String)
+                              Assert.Empty(Enter(frm.txtSearchHn, hn))
+                              Enter(frm.TextBoxX4, "60")
+                              Enter(frm.TextBoxX5, "160")
+                              Assert.Empty(Enter(frm.txtSearchLab, search))
+                              Pick(frm.DataGridViewX1, 0)
+                          End Sub
+            pickFor("hba1c")
+            Assert.Empty(Click(frm.ButtonX2))
+            pickFor("fbs")
+            Assert.Equal("001", Col0(frm.DataGridViewX3))
+            Assert.Empty(Click(frm.ButtonX1))
+            Assert.Equal("001", Orders(vn))
+            Assert.Empty(Enter(frm.txtSearchHn, hn))
+            Assert.True(frm.DataGridViewX2.Visible)
+            HistoryShows(frm.DataGridViewX2, vn)
         End Using
     End Sub
 
     <Fact>
     Public Sub AncSendsPickedTestsWithGestationalAge()
         Using main = SignInUnit()
-            Dim vn = Visit(main, "000103")
+            Dim hn = NewPatient("2")
+            Dim vn = Visit(main, hn)
             Dim frm = Open(Of frmSendLabAnc)(main, main.สงLabANCToolStripMenuItem)
-            Assert.Empty(Enter(frm.txtSearchHn, "000103"))
-            Assert.False(frm.txtSearchLab.Enabled)
-            Assert.Equal({"กรุณากรอกอายุครรภ์"}, Enter(frm.TextBoxX4, ""))
-            Assert.Empty(Enter(frm.TextBoxX4, "12"))
-            Assert.Empty(Enter(frm.txtSearchLab, "cbc"))
-            Pick(frm.DataGridViewX1, 0)
+            For Each escaped In {True, False}
+                Assert.Empty(Enter(frm.txtSearchHn, hn))
+                Assert.False(frm.txtSearchLab.Enabled)
+                Assert.Equal({"กรุณากรอกอายุครรภ์"}, Enter(frm.TextBoxX4, ""))
+                Assert.Empty(Enter(frm.TextBoxX4, "12"))
+                Assert.Empty(Enter(frm.txtSearchLab, "cbc"))
+                Pick(frm.DataGridViewX1, 0)
+                ' Escape, answered Yes, drops the test picked before it.
+                If escaped Then Assert.Equal({"ต้องการยกเลิกใช่หรือไม่"}, Boxes(Sub() Press(frm, "Escape"), DialogResult.Yes))
+            Next
             Assert.Equal("050", Col0(frm.DataGridViewX3))
             Assert.Empty(Click(frm.ButtonX1))
             Assert.Equal("050", Orders(vn))
             Assert.Equal("62", Sql("SELECT group_concat(pttype) FROM lbbk WHERE vn = @p0", vn))
             Assert.Equal("12|62|1", Sql("SELECT ga, pttype, labtype FROM ovst WHERE vn = @p0", vn))
+            Assert.Empty(Enter(frm.txtSearchHn, hn))
+            Assert.True(frm.DataGridViewX2.Visible)
+            HistoryShows(frm.DataGridViewX2, vn)
         End Using
     End Sub
 
@@ -175,6 +225,10 @@ Public Class SendLabTests
             Assert.Equal("-|62|1", Sql("SELECT ga, pttype, labtype FROM ovst WHERE vn = @p0", vn))
             Assert.Empty(Enter(frm.txtSearchCid, "3100600234561"))
             HistoryShows(frm.DataGridViewX2, vn)
+            ' After a routine was sent, a test picked by hand starts a list of its own.
+            Assert.Empty(Enter(frm.txtSearchLab, "cbc"))
+            Pick(frm.DataGridViewX1, 0)
+            Assert.Equal("050", Col0(frm.DataGridViewX3))
         End Using
     End Sub
 
@@ -207,15 +261,20 @@ Public Class SendLabTests
             Assert.Equal("2", Sql("SELECT labtype FROM ovst WHERE vn = @p0", vn))
             Assert.Empty(Enter(frm.txtSearchCid, "3410100555552"))
             HistoryShows(frm.DataGridViewX2, vn)
+            ' An unreachable server gives the not-found message.
+            db.f = "http://localhost:1"
+            Assert.Equal({"ไม่พบข้อมูล : 000105 ที่ค้นหากรุณาลงทะเบียน"}, Enter(frm.txtSearchHn, "000105"))
+            db.Connectserver()
         End Using
     End Sub
 
     <Fact>
     Public Sub PccSendsPickedTests()
         Using main = SignInUnit()
-            Dim vn = Visit(main, "000101")
+            Dim hn = NewPatient("1")
+            Dim vn = Visit(main, hn)
             Dim frm = Open(Of frmpcc)(main, main.สงLabPCCToolStripMenuItem)
-            Assert.Empty(Enter(frm.txtSearchHn, "000101"))
+            Assert.Empty(Enter(frm.txtSearchHn, hn))
             Assert.Empty(Enter(frm.txtSearchLab, "fbs"))
             Assert.Equal("502", Col0(frm.DataGridViewX1))
             Pick(frm.DataGridViewX1, 0)
@@ -223,6 +282,13 @@ Public Class SendLabTests
             Assert.Empty(Click(frm.ButtonX1))
             Assert.Equal("502", Orders(vn))
             Assert.Equal("p", Sql("SELECT labtype FROM ovst WHERE vn = @p0", vn))
+            Assert.Empty(Enter(frm.txtSearchHn, hn))
+            Assert.True(frm.DataGridViewX2.Visible)
+            HistoryShows(frm.DataGridViewX2, vn)
+            ' An unreachable server gives the not-found message.
+            db.f = "http://localhost:1"
+            Assert.Equal({"ไม่พบข้อมูล : " & hn & " ที่ค้นหากรุณาลงทะเบียน"}, Enter(frm.txtSearchHn, hn))
+            db.Connectserver()
         End Using
     End Sub
 End Class

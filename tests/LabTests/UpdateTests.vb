@@ -39,12 +39,13 @@ Public Class UpdateTests
     End Sub
 
     <Fact>
-    Public Sub UpdateWithServerDownShowsFailureAndStaysOpen()
+    Public Sub UpdateWithServerDownShowsFailureStaysOpenAndKeepsTheOldProgram()
         Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         listener.Start()
         Dim port = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
         listener.Stop()
         Dim dir = UpdaterIn("http://localhost:" & port & "/scanchart/uploads/lablinkgate.exe")
         Assert.False(RunUpdate(dir))
+        Assert.Equal("old build", File.ReadAllText(Path.Combine(dir, "lablinkgate.exe")))
     End Sub
 End Class

@@ -17,6 +17,8 @@ Public Class ViewerTests
                 If Form.ActiveForm Is viewer Then Exit For
             Next
             Dim grid = viewer.DataGridViewX1
+            ' The LN column stays in the grid, hidden, and the other columns get their widths.
+            Assert.Equal("False 130 280", String.Join(" ", grid.Columns(0).Visible, grid.Columns(1).Width, grid.Columns(2).Width))
             Dim shown = Function() CStr(grid.SelectedRows(0).Cells(0).Value) & " " & CStr(viewer.DataGridViewX2.Rows(0).Cells(0).Value) & " " & CStr(viewer.DataGridViewX2.Rows(0).Cells(1).Value)
             ' Newest first: HbA1c's row is just above HCT's.
             ClickCell(grid, 1, grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = hct).Index)
@@ -26,6 +28,10 @@ Public Class ViewerTests
             Assert.Equal(hba1c & " HbA1c 6.1", shown())
             Press(grid, "Down")
             Assert.Equal(hct & " HCT 36", shown())
+            ' With the server unreachable, clicking an order leaves the viewer open.
+            pcc.db.f = "http://localhost:1"
+            ClickCell(grid, 1, 0)
+            pcc.db.Connectserver()
             Press(grid, "Escape")
             Assert.True(viewer.IsDisposed)
         End Using
