@@ -42,8 +42,9 @@ Public Class SendLabTests
         Return Sql("SELECT group_concat(labcode) FROM (SELECT labcode FROM lbbk WHERE vn = @p0 ORDER BY ln)", vn)
     End Function
 
-    ''' <summary>Checks that the history grid starts with the visit's orders, newest first.</summary>
+    ''' <summary>Checks that the history grid is shown and starts with the visit's orders, newest first.</summary>
     Private Sub HistoryShows(grid As DataGridView, vn As String)
+        Assert.True(grid.Visible)
         Dim lns = Sql("SELECT group_concat(ln) FROM (SELECT ln FROM lbbk WHERE vn = @p0 ORDER BY ln DESC)", vn)
         Assert.Equal(lns, Col0(grid, lns.Split(","c).Length))
     End Sub
@@ -174,7 +175,6 @@ Public Class SendLabTests
             Assert.Empty(Click(frm.ButtonX1))
             Assert.Equal("001", Orders(vn))
             Assert.Empty(Enter(frm.txtSearchHn, hn))
-            Assert.True(frm.DataGridViewX2.Visible)
             HistoryShows(frm.DataGridViewX2, vn)
         End Using
     End Sub
@@ -201,7 +201,6 @@ Public Class SendLabTests
             Assert.Equal("62", Sql("SELECT group_concat(pttype) FROM lbbk WHERE vn = @p0", vn))
             Assert.Equal("12|62|1", Sql("SELECT ga, pttype, labtype FROM ovst WHERE vn = @p0", vn))
             Assert.Empty(Enter(frm.txtSearchHn, hn))
-            Assert.True(frm.DataGridViewX2.Visible)
             HistoryShows(frm.DataGridViewX2, vn)
         End Using
     End Sub
@@ -283,7 +282,6 @@ Public Class SendLabTests
             Assert.Equal("502", Orders(vn))
             Assert.Equal("p", Sql("SELECT labtype FROM ovst WHERE vn = @p0", vn))
             Assert.Empty(Enter(frm.txtSearchHn, hn))
-            Assert.True(frm.DataGridViewX2.Visible)
             HistoryShows(frm.DataGridViewX2, vn)
             ' An unreachable server gives the not-found message.
             db.f = "http://localhost:1"
