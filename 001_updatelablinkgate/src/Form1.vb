@@ -8,8 +8,8 @@ Public Class Form1
 
     Public Sub Download()
 
-        Dim sourceFile As String = My.Application.Info.DirectoryPath
-        Dim destinationFile As String = sourceFile & "\lablinkgate.exe"
+        Dim directoryName As String = My.Application.Info.DirectoryPath
+        Dim destinationFile As String = directoryName & "\lablinkgate.exe"
 
 
         Dim fileURL As String = My.Settings.UpdateUrl
@@ -17,8 +17,7 @@ Public Class Form1
 
         ' Get the name of the file from the FileURL
         myFileName = My.Computer.FileSystem.GetName(fileURL)
-        Dim myFile As String = sourceFile
-        Dim myDestinationFile As String = myFile & "\" & myFileName
+        Dim myDestinationFile As String = directoryName & "\" & myFileName
         Try
             ' The new program is downloaded beside the old one, which is replaced only once the
             ' download has succeeded, so a failed update leaves the working program in place.
