@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Net
 Imports DevComponents.DotNetBar
-Imports MySql.Data.MySqlClient
 Imports Newtonsoft.Json
 Public Class frmShowLab
     ''' <summary>
@@ -52,8 +51,8 @@ Public Class frmShowLab
                     ' Column 0 holds the LN and is kept in the grid, hidden, because the
                     ' selection handlers read the LN from cell 0 of the selected row.
                     .Columns(0).Visible = False
-                    .Columns(1).Width = "130"
-                    .Columns(2).Width = "280"
+                    .Columns(1).Width = 130
+                    .Columns(2).Width = 280
 
                 End With
             Else
@@ -122,8 +121,8 @@ Public Class frmShowLab
                     .Font = New Drawing.Font("th sarabunpsk", 16, FontStyle.Bold)
                     .Columns(0).HeaderText = "ค่า Lab"
                     .Columns(1).HeaderText = "ผลการตรวจ"
-                    .Columns(0).Width = "100"
-                    .Columns(1).Width = "130"
+                    .Columns(0).Width = 100
+                    .Columns(1).Width = 130
 
                 End With
             Else
