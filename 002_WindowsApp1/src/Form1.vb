@@ -19,7 +19,7 @@ Public Class Form1
     ''' </summary>
     Public Sub ShowPerson(ByVal pmedthod As String, ByVal recurl As String)
 
-        Dim url As String = f + recurl + pmedthod
+        Dim url As String = server_url + recurl + pmedthod
         Dim req As WebRequest = WebRequest.Create(url)
 
         req.Method = "GET"
@@ -77,13 +77,13 @@ Public Class Form1
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Connectserver()
-        ' LoadStaff needs f and jwt_token, so it runs after Connectserver.
+        ' LoadStaff needs server_url and jwt_token, so it runs after Connectserver.
         LoadStaff("staff")
 
     End Sub
 
     Public Sub LoadPttypeList(p_pttypelist As String)
-        Dim url As String = f + "/pttypelist?pttype=" + p_pttypelist
+        Dim url As String = server_url + "/pttypelist?pttype=" + p_pttypelist
 
         Dim req As WebRequest = WebRequest.Create(url)
 
@@ -111,7 +111,7 @@ Public Class Form1
 
     End Sub
     Public Sub LoadStaff(p_staff As String)
-        Dim url As String = f + "/pttypelist?pttype=" + p_staff
+        Dim url As String = server_url + "/pttypelist?pttype=" + p_staff
 
         Dim req As WebRequest = WebRequest.Create(url)
 
@@ -143,7 +143,7 @@ Public Class Form1
         Dim repath As String
 
         Dim uri As String
-        uri = f + "/login"
+        uri = server_url + "/login"
         Dim req As WebRequest = WebRequest.Create(uri)
         req.Method = "POST"
 
@@ -217,7 +217,7 @@ Public Class Form1
         pDateTime = DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss", New CultureInfo("en-US"))
 
         Dim uri As String
-        uri = f + "/registercard"
+        uri = server_url + "/registercard"
         Dim req As WebRequest = WebRequest.Create(uri)
         req.Method = "POST"
 
@@ -284,7 +284,7 @@ Public Class Form1
     ''' </summary>
     Public Sub showVN(pmedthod As String, pdatettm As String)
         savetime = ""
-        Dim url As String = f + "/personovsthn?hn=" + pmedthod + "&vstdttm=" + pdatettm
+        Dim url As String = server_url + "/personovsthn?hn=" + pmedthod + "&vstdttm=" + pdatettm
 
         Dim req As WebRequest = WebRequest.Create(url)
 
@@ -342,7 +342,7 @@ Public Class Form1
         thdate = "o" & thdate
 
         Dim uri As String
-        uri = f + "/registeroday"
+        uri = server_url + "/registeroday"
         Dim req As WebRequest = WebRequest.Create(uri)
         req.Method = "POST"
 
@@ -388,7 +388,7 @@ Public Class Form1
         pday = thdate
 
         Dim uri As String
-        uri = f + "/registerlab"
+        uri = server_url + "/registerlab"
         Dim req As WebRequest = WebRequest.Create(uri)
         req.Method = "POST"
 

@@ -2,7 +2,7 @@
 ''' Values shared by every screen: the lab server's base address and the signed-in session.
 ''' </summary>
 Public Module db
-    Public f As String
+    Public server_url As String
     Public jwt_token As String
     Public user_token As String
     Public pass_token As String
@@ -13,9 +13,9 @@ Public Module db
     Public staff As String
 
     ''' <summary>
-    ''' Sets f from the ServerUrl setting.
+    ''' Sets server_url from the ServerUrl setting.
     ''' </summary>
     Public Sub Connectserver()
-        f = My.Settings.ServerUrl
+        server_url = My.Settings.ServerUrl
     End Sub
 End Module

@@ -13,7 +13,7 @@ Public Class frmExportData
     End Sub
     Sub LoadLabName()
         Dim sUrl As String
-        sUrl = f & "/loadlabname"
+        sUrl = server_url & "/loadlabname"
         Dim request As WebRequest = WebRequest.Create(sUrl)
         request.Method = "GET"
         request.ContentType = "application/json"
@@ -139,7 +139,7 @@ Public Class frmExportData
     End Sub
     Sub ReportBun(ByVal purl As String, ByVal strdate As String, ByVal stpdate As String, ByVal userid As String, ByVal pcucode As String)
         Dim sUrl As String
-        sUrl = f & purl & strdate & stpdate & userid & pcucode
+        sUrl = server_url & purl & strdate & stpdate & userid & pcucode
         Dim request As WebRequest = WebRequest.Create(sUrl)
         request.Method = "GET"
         request.ContentType = "application/json"
@@ -170,7 +170,7 @@ Public Class frmExportData
     End Sub
     Sub LoadLabFiles(ByVal labcode As String)
         Dim sUrl As String
-        sUrl = f & "/labfiles?labcode=" & labcode
+        sUrl = server_url & "/labfiles?labcode=" & labcode
         Dim request As WebRequest = WebRequest.Create(sUrl)
         request.Method = "GET"
         request.ContentType = "application/json"

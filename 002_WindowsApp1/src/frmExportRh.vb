@@ -33,7 +33,7 @@ Public Class frmExportRh
 
     End Sub
     Sub ShowGetRh(ByVal strdate As String, ByVal stpdate As String, ByVal userid As String, ByVal pcucode As String)
-        Dim _url As String = db.f & strdate & stpdate & userid & pcucode
+        Dim _url As String = db.server_url & strdate & stpdate & userid & pcucode
         Dim _Request As System.Net.WebRequest = System.Net.HttpWebRequest.Create(_url)
         _Request.Method = "GET"
         _Request.ContentType = "application/json"
@@ -64,7 +64,7 @@ Public Class frmExportRh
         End Try
     End Sub
     Sub ShowPcuCode()
-        Dim _url As String = db.f & "/loadpcucode"
+        Dim _url As String = db.server_url & "/loadpcucode"
         Dim _Request As System.Net.WebRequest = System.Net.HttpWebRequest.Create(_url)
         _Request.Method = "GET"
         _Request.ContentType = "application/json"

@@ -20,7 +20,7 @@ Public Class frmListSend
 
     End Sub
     Public Sub ShowListSend(ByVal strdate As String, ByVal stpdate As String, ByVal userid As String, ByVal pcucode As String)
-        Dim url As String = db.f + strdate + stpdate + userid + pcucode
+        Dim url As String = db.server_url + strdate + stpdate + userid + pcucode
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"
@@ -56,7 +56,7 @@ Public Class frmListSend
     ''' Same as ShowListSend, but without user or unit filters.
     ''' </summary>
     Public Sub ShowListAdmin(ByVal strdate As String, ByVal stpdate As String)
-        Dim url As String = db.f + strdate + stpdate
+        Dim url As String = db.server_url + strdate + stpdate
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"

@@ -17,7 +17,7 @@ Public Class frmListTest
     ''' Fills the combo with pcuname as its display text and pcucode as its value.
     ''' </summary>
     Public Sub ShowPcuCode()
-        Dim api_url As String = db.f + "/loadpcucode"
+        Dim api_url As String = db.server_url + "/loadpcucode"
         Dim request As WebRequest = WebRequest.Create(api_url)
         request.Method = "GET"
         request.ContentType = "application/json"
@@ -46,12 +46,12 @@ Public Class frmListTest
         ' The fixed en-US culture keeps the year Gregorian whatever the machine's culture is.
         Dim frmMM = dtpStr.Value.ToString("yyyy-MM-dd", New CultureInfo("en-US"))
         Dim toDD = dtpStp.Value.ToString("yyyy-MM-dd", New CultureInfo("en-US"))
-        ' The two arguments are URL fragments joined in order after db.f, e.g.
+        ' The two arguments are URL fragments joined in order after db.server_url, e.g.
         ' "/labreporttest?strdate=2020-01-01" + "&stpdate=2020-01-31".
         ShowTest("/labreporttest?strdate=" + frmMM, "&stpdate=" + toDD)
     End Sub
     Public Sub ShowTest(strdate As String, stpdate As String)
-        Dim api_url As String = db.f + strdate + stpdate
+        Dim api_url As String = db.server_url + strdate + stpdate
         Dim request As WebRequest = WebRequest.Create(api_url)
         request.Method = "GET"
         request.ContentType = "application/json"

@@ -17,7 +17,7 @@ Public Class frmLogin
         db.Connectserver()
     End Sub
     Public Sub genToken()
-        Dim purl As String = db.f & "/login"
+        Dim purl As String = db.server_url & "/login"
 
 
         Dim strResult As String
@@ -115,7 +115,7 @@ Public Class frmLogin
     Sub GetPcuCode(ByVal purl As String, ByVal pcucode As String)
 
 
-        Dim af As String = db.f & purl & pcucode
+        Dim af As String = db.server_url & purl & pcucode
         Dim request As WebRequest = WebRequest.Create(af)
         request.Method = "GET"
         request.ContentType = "application/json"
@@ -143,7 +143,7 @@ Public Class frmLogin
         End Try
     End Sub
     Sub GetVerSion()
-        Dim af As String = db.f & "/loadversion"
+        Dim af As String = db.server_url & "/loadversion"
         Dim request As WebRequest = WebRequest.Create(af)
         request.Method = "GET"
         request.ContentType = "application/json"

@@ -20,7 +20,7 @@ Public Class frmSendLab
         Dim valuerequest As System.Net.WebRequest
         ' recurl must end with its query key and "=", because the value is appended directly after
         ' it.
-        Dim uri As String = db.f + recurl + pmedthod
+        Dim uri As String = db.server_url + recurl + pmedthod
         valuerequest = System.Net.WebRequest.Create(uri)
         valuerequest.Method = "GET"
         valuerequest.ContentType = "application/json"
@@ -131,7 +131,7 @@ Public Class frmSendLab
     ''' </summary>
     Sub genToken()
         Dim resulttext As String
-        Dim requrl As String = db.f + "/login"
+        Dim requrl As String = db.server_url + "/login"
         Dim signin As System.Net.WebRequest
         Dim response As System.Net.WebResponse
         Dim datastream As System.IO.Stream
@@ -182,7 +182,7 @@ Public Class frmSendLab
         Dim valuerequest As System.Net.WebRequest
         ' Here the first argument is the path with its query key and the second is the value, the
         ' opposite of the other lookups.
-        Dim uri As String = db.f + pmedthod + recurl
+        Dim uri As String = db.server_url + pmedthod + recurl
 
         valuerequest = System.Net.WebRequest.Create(uri)
         valuerequest.Method = "GET"
@@ -235,7 +235,7 @@ Public Class frmSendLab
         Dim resulttext As String
         Dim strData As System.Data.DataTable
         Dim valuerequest As System.Net.WebRequest
-        Dim uri As String = db.f + recurl + pmedthod + typelab
+        Dim uri As String = db.server_url + recurl + pmedthod + typelab
 
         valuerequest = System.Net.WebRequest.Create(uri)
         valuerequest.Method = "GET"
@@ -335,7 +335,7 @@ Public Class frmSendLab
             ' would be skipped here.
             For i As Integer = 0 To DataGridViewX3.Rows.Count - 2
 
-                requrl = db.f + "/registerlbbk"
+                requrl = db.server_url + "/registerlbbk"
                 Dim sendlabResponse As System.Net.WebRequest
                 sendlabResponse = WebRequest.Create(requrl)
                 sendlabResponse.Method = "POST"
@@ -438,7 +438,7 @@ Public Class frmSendLab
         Dim resulttext As String
         Dim strData As System.Data.DataTable
         Dim valuerequest As System.Net.WebRequest
-        Dim uri As String = db.f + recurl + pmedthod + pcucode
+        Dim uri As String = db.server_url + recurl + pmedthod + pcucode
 
         valuerequest = System.Net.WebRequest.Create(uri)
         valuerequest.Method = "GET"
@@ -561,7 +561,7 @@ Public Class frmSendLab
         Dim reader As System.IO.StreamReader
 
 
-        requrl = db.f + "/bwheight"
+        requrl = db.server_url + "/bwheight"
         Dim updateBw As System.Net.WebRequest
         updateBw = WebRequest.Create(requrl)
         updateBw.Method = "POST"
@@ -595,7 +595,7 @@ Public Class frmSendLab
         Dim reader As System.IO.StreamReader
 
 
-        requrl = db.f + "/updatelabtype"
+        requrl = db.server_url + "/updatelabtype"
         Dim updateLabtype As System.Net.WebRequest
         updateLabtype = WebRequest.Create(requrl)
         updateLabtype.Method = "POST"

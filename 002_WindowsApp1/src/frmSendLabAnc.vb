@@ -18,7 +18,7 @@ Public Class frmSendLabAnc
     ''' </summary>
     Dim pttypeid, pday, pDateTime, pvn, pMale As String
     Sub ShowPerson(ByVal pmedthod As String, ByVal recurl As String)
-        Dim request As WebRequest = WebRequest.Create(f & recurl & pmedthod)
+        Dim request As WebRequest = WebRequest.Create(server_url & recurl & pmedthod)
         ' Reset before the request so a lookup that fails before column 7 is read leaves no value
         ' from the previous patient.
         pMale = vbNullString
@@ -108,7 +108,7 @@ Public Class frmSendLabAnc
     ''' </summary>
     Sub genToken()
         Dim read As String
-        Dim url As String = f & "/login"
+        Dim url As String = server_url & "/login"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         Dim postData As String = """username"":""" & user_token & """,""password"":""" & pass_token & """"
@@ -141,7 +141,7 @@ Public Class frmSendLabAnc
     End Sub
     Public Sub SearchLab(ByVal pmedthod As String, ByVal recurl As String, ByVal typelab As String)
 
-        Dim request As WebRequest = WebRequest.Create(f & recurl & pmedthod & typelab)
+        Dim request As WebRequest = WebRequest.Create(server_url & recurl & pmedthod & typelab)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & jwt_token)
@@ -179,7 +179,7 @@ Public Class frmSendLabAnc
     End Sub
     Public Sub ListLab(ByVal recurl As String, ByVal pmedthod As String, ByVal pcucode As String)
 
-        Dim request As WebRequest = WebRequest.Create(f & recurl & pmedthod & pcucode)
+        Dim request As WebRequest = WebRequest.Create(server_url & recurl & pmedthod & pcucode)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & jwt_token)
@@ -250,7 +250,7 @@ Public Class frmSendLabAnc
     ''' </summary>
     Sub UpdateOvstGa()
         Dim strURL As String
-        strURL = f & "/updatega"
+        strURL = server_url & "/updatega"
         Dim request As WebRequest = WebRequest.Create(strURL)
         request.Method = "POST"
         Dim postData As String = """ga"":""" & TextBoxX4.Text & """,""vn"":""" & pvn & """"
@@ -274,7 +274,7 @@ Public Class frmSendLabAnc
     End Sub
     Sub UpdateOvstLabType()
         Dim strURL As String
-        strURL = f & "/updatelabtype"
+        strURL = server_url & "/updatelabtype"
         Dim request As WebRequest = WebRequest.Create(strURL)
         request.Method = "POST"
         Dim labtype As String = "1"
@@ -298,7 +298,7 @@ Public Class frmSendLabAnc
     End Sub
     Sub UpdateOvstPttype()
         Dim strURL As String
-        strURL = f & "/updatepttype"
+        strURL = server_url & "/updatepttype"
         Dim pttypeid As String = "62"
         Dim request As WebRequest = WebRequest.Create(strURL)
         request.Method = "POST"
@@ -348,7 +348,7 @@ Public Class frmSendLabAnc
             ' placeholder. Each remaining row becomes one POST to /registerlbbk, with the code
             ' read from cell 0.
             For i = 0 To DataGridViewX3.Rows.Count - 2
-                Dim url As String = f & "/registerlbbk"
+                Dim url As String = server_url & "/registerlbbk"
                 request = WebRequest.Create(url)
                 request.Method = "POST"
                 labcode = (DataGridViewX3.Rows(i).Cells(0).Value)
@@ -499,9 +499,9 @@ Public Class frmSendLabAnc
     Public Sub SearchLabRoutein(ByVal pmedthod As String, ByVal recurl As String)
 
         ' Here pmedthod carries the path and recurl the query value, the reverse of SearchLab and
-        ' ShowPerson. For example, "/labroutein?typelab=" and "2" give f &
+        ' ShowPerson. For example, "/labroutein?typelab=" and "2" give server_url &
         ' "/labroutein?typelab=2".
-        Dim request As WebRequest = WebRequest.Create(f & pmedthod & recurl)
+        Dim request As WebRequest = WebRequest.Create(server_url & pmedthod & recurl)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & jwt_token)

@@ -34,7 +34,7 @@ Public Class frmSendLabStool
 
     Sub ShowPerson(pmedthod As String, recurl As String)
         ' The search value is appended straight after the query key that recurl ends with.
-        Dim urls = f & recurl & pmedthod
+        Dim urls = server_url & recurl & pmedthod
 
         Dim request As WebRequest = WebRequest.Create(urls)
         request.Method = "GET"
@@ -105,7 +105,7 @@ Public Class frmSendLabStool
         ButtonX2.Enabled = False
     End Sub
     Sub ListLab(recurl As String, pmedthod As String, pcucode As String)
-        Dim urls = f & recurl & pmedthod & pcucode
+        Dim urls = server_url & recurl & pmedthod & pcucode
 
         Dim request As WebRequest = WebRequest.Create(urls)
         request.Method = "GET"
@@ -151,7 +151,7 @@ Public Class frmSendLabStool
         End If
     End Sub
     Sub SearchLab(pmedthod As String, recurl As String, typelab As String)
-        Dim urls = f & recurl & pmedthod & typelab
+        Dim urls = server_url & recurl & pmedthod & typelab
 
         Dim request As WebRequest = WebRequest.Create(urls)
         request.Method = "GET"
@@ -270,7 +270,7 @@ Public Class frmSendLabStool
         ' 4 and i runs 0 to 2.
         For i As Integer = 0 To DataGridViewX3.Rows.Count - 2
 
-            Dim ServerUri As String = f & "/registerlbbk"
+            Dim ServerUri As String = server_url & "/registerlbbk"
             Dim request As WebRequest = WebRequest.Create(ServerUri)
             request.Method = "POST"
             Requestlabcode = DataGridViewX3.Rows(i).Cells(0).Value
@@ -347,7 +347,7 @@ Public Class frmSendLabStool
     Sub UpdateOvstLabType()
         Dim request As WebRequest
         Dim response As WebResponse
-        Dim ServerUri As String = f & "/updatelabtype"
+        Dim ServerUri As String = server_url & "/updatelabtype"
         request = WebRequest.Create(ServerUri)
 
         request.Method = "POST"

@@ -5,12 +5,12 @@ Public Class frmexportanc
     Private _curCulture As Globalization.CultureInfo
     Private pPcucode As String
     ''' <summary>
-    ''' purl is appended to the base address in db.f. The insert always follows, using the signed-in
-    ''' user's token and unit code.
+    ''' purl is appended to the base address in db.server_url. The insert always follows, using the
+    ''' signed-in user's token and unit code.
     ''' </summary>
     Public Sub createtableanc(ByVal purl As String)
 
-        Dim url As String = db.f & purl
+        Dim url As String = db.server_url & purl
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 
@@ -35,7 +35,7 @@ Public Class frmexportanc
     ''' </summary>
     Public Sub updatetablehivab()
 
-        Dim url As String = db.f & "/updatehivab"
+        Dim url As String = db.server_url & "/updatehivab"
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 
@@ -54,7 +54,7 @@ Public Class frmexportanc
     End Sub
     Public Sub updatetableabo()
 
-        Dim url As String = db.f & "/updatetableabo"
+        Dim url As String = db.server_url & "/updatetableabo"
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 
@@ -73,7 +73,7 @@ Public Class frmexportanc
     End Sub
     Public Sub updatetablerh()
 
-        Dim url As String = db.f & "/updatetablerh"
+        Dim url As String = db.server_url & "/updatetablerh"
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 
@@ -92,7 +92,7 @@ Public Class frmexportanc
     End Sub
     Public Sub updatetablehct()
 
-        Dim url As String = db.f & "/updatetablehct"
+        Dim url As String = db.server_url & "/updatetablehct"
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 
@@ -111,7 +111,7 @@ Public Class frmexportanc
     End Sub
     Public Sub updatetablemcv()
 
-        Dim url As String = db.f & "/updatetablemcv"
+        Dim url As String = db.server_url & "/updatetablemcv"
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 
@@ -130,7 +130,7 @@ Public Class frmexportanc
     End Sub
     Public Sub updatetablemch()
 
-        Dim url As String = db.f & "/updatetablemch"
+        Dim url As String = db.server_url & "/updatetablemch"
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 
@@ -149,7 +149,7 @@ Public Class frmexportanc
     End Sub
     Public Sub updatetabledcip()
 
-        Dim url As String = db.f & "/updatetabledcip"
+        Dim url As String = db.server_url & "/updatetabledcip"
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 
@@ -168,7 +168,7 @@ Public Class frmexportanc
     End Sub
     Public Sub updatetablevdrl()
 
-        Dim url As String = db.f & "/updatetablevdrl"
+        Dim url As String = db.server_url & "/updatetablevdrl"
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 
@@ -187,7 +187,7 @@ Public Class frmexportanc
     End Sub
     Public Sub updatetablehbsag()
 
-        Dim url As String = db.f & "/updatetablehbsag"
+        Dim url As String = db.server_url & "/updatetablehbsag"
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 
@@ -206,7 +206,7 @@ Public Class frmexportanc
     End Sub
     Public Sub deletetableanc()
 
-        Dim url As String = db.f & "/deletetableanc"
+        Dim url As String = db.server_url & "/deletetableanc"
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 
@@ -248,7 +248,7 @@ Public Class frmexportanc
     End Sub
     Public Sub inserttableanc(ByVal userid As String, pcucode As String)
 
-        Dim url As String = db.f & "/inserttableanc"
+        Dim url As String = db.server_url & "/inserttableanc"
 
         ' Formatting with en-US forces the Gregorian calendar. Under a Thai culture, the year
         ' would otherwise come out as 2563 instead of 2020, for example "2563-01-15" rather than
@@ -321,7 +321,7 @@ Public Class frmexportanc
     End Sub
     Public Sub ShowAnc(ByVal strdate As String, stpdate As String, ByVal userid As String, pcucode As String)
 
-        Dim url As String = db.f & strdate & stpdate & userid & pcucode
+        Dim url As String = db.server_url & strdate & stpdate & userid & pcucode
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 
@@ -361,7 +361,7 @@ Public Class frmexportanc
     End Sub
     Public Sub ShowAncAdmin(ByVal strdate As String, stpdate As String)
 
-        Dim url As String = db.f & strdate & stpdate
+        Dim url As String = db.server_url & strdate & stpdate
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 
@@ -467,7 +467,7 @@ Public Class frmexportanc
         ExportExcel()
     End Sub
     Sub ShowPcuCode()
-        Dim url As String = db.f & "/loadpcucode"
+        Dim url As String = db.server_url & "/loadpcucode"
 
         Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
 

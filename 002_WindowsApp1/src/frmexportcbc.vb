@@ -23,9 +23,9 @@ Public Class frmexportcbc
     End Sub
     Dim pPcucode As String
     Public Sub ShowCBCPccAdmin(strdate As String, stpdate As String)
-        ' The URL is plain concatenation of db.f and the prefixed parts; no separator is added
-        ' here.
-        Dim url = db.f + strdate + stpdate
+        ' The URL is plain concatenation of db.server_url and the prefixed parts; no separator is
+        ' added here.
+        Dim url = db.server_url + strdate + stpdate
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"
@@ -61,7 +61,7 @@ Public Class frmexportcbc
     ''' code.
     ''' </summary>
     Public Sub ShowCBCPcc(strdate As String, stpdate As String, userid As String, pcucode As String)
-        Dim url = db.f + strdate + stpdate + userid + pcucode
+        Dim url = db.server_url + strdate + stpdate + userid + pcucode
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"
@@ -99,7 +99,7 @@ Public Class frmexportcbc
     ''' picker is hidden.
     ''' </summary>
     Public Sub ShowPcuCode()
-        Dim url = db.f + "/loadpcucode"
+        Dim url = db.server_url + "/loadpcucode"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"

@@ -8,7 +8,7 @@ Imports Excel = Microsoft.Office.Interop.Excel
 Public Class frmexportncd
     Public Sub createtablencd()
 
-        Dim u As String = db.f & "/createtablencd"
+        Dim u As String = db.server_url & "/createtablencd"
         Dim req_createTablencd As WebRequest = WebRequest.Create(u)
         req_createTablencd.Method = "POST"
         req_createTablencd.ContentType = "application/json"
@@ -26,7 +26,7 @@ Public Class frmexportncd
     End Sub
     Public Sub updatetablebun()
 
-        Dim u As String = db.f & "/updatetablebun"
+        Dim u As String = db.server_url & "/updatetablebun"
         Dim req_createTablencd As WebRequest = WebRequest.Create(u)
         req_createTablencd.Method = "POST"
         req_createTablencd.ContentType = "application/json"
@@ -43,7 +43,7 @@ Public Class frmexportncd
     End Sub
     Public Sub updatetabletg()
 
-        Dim u As String = db.f & "/updatetabletg"
+        Dim u As String = db.server_url & "/updatetabletg"
         Dim req_createTablencd As WebRequest = WebRequest.Create(u)
         req_createTablencd.Method = "POST"
         req_createTablencd.ContentType = "application/json"
@@ -60,7 +60,7 @@ Public Class frmexportncd
     End Sub
     Public Sub updatetablelchol()
 
-        Dim u As String = db.f & "/updatetablelcholncd"
+        Dim u As String = db.server_url & "/updatetablelcholncd"
         Dim req_createTablencd As WebRequest = WebRequest.Create(u)
         req_createTablencd.Method = "POST"
         req_createTablencd.ContentType = "application/json"
@@ -77,7 +77,7 @@ Public Class frmexportncd
     End Sub
     Public Sub updatetablehba1c()
 
-        Dim u As String = db.f & "/updatetablehba1c"
+        Dim u As String = db.server_url & "/updatetablehba1c"
         Dim req_createTablencd As WebRequest = WebRequest.Create(u)
         req_createTablencd.Method = "POST"
         req_createTablencd.ContentType = "application/json"
@@ -94,7 +94,7 @@ Public Class frmexportncd
     End Sub
     Public Sub updatetablegfr()
 
-        Dim u As String = db.f & "/updatetablegfr"
+        Dim u As String = db.server_url & "/updatetablegfr"
         Dim req_createTablencd As WebRequest = WebRequest.Create(u)
         req_createTablencd.Method = "POST"
         req_createTablencd.ContentType = "application/json"
@@ -111,7 +111,7 @@ Public Class frmexportncd
     End Sub
     Public Sub deletetablencd()
 
-        Dim u As String = db.f & "/deletetablencd"
+        Dim u As String = db.server_url & "/deletetablencd"
         Dim req_createTablencd As WebRequest = WebRequest.Create(u)
         req_createTablencd.Method = "POST"
         req_createTablencd.ContentType = "application/json"
@@ -126,7 +126,7 @@ Public Class frmexportncd
         response_createTablencd.Close()
     End Sub
     Public Sub inserttablencd(userid As String, pcucode As String)
-        Dim u As String = db.f & "/inserttablencd"
+        Dim u As String = db.server_url & "/inserttablencd"
         ' Both dates use en-US so the Gregorian calendar and ASCII digits apply whatever the
         ' machine culture is, e.g. 31 Jan 2020 becomes "2020-01-31" for the server and the query
         ' string.
@@ -181,7 +181,7 @@ Public Class frmexportncd
     ''' </summary>
     Public Sub ShowNcd(strdate As String, stpdate As String, userid As String, pcucode As String)
 
-        Dim u As String = db.f & strdate & stpdate & userid & pcucode
+        Dim u As String = db.server_url & strdate & stpdate & userid & pcucode
         Dim reqremedicine As WebRequest = WebRequest.Create(u)
         reqremedicine.Method = "GET"
         reqremedicine.ContentType = "application/json"
@@ -301,7 +301,7 @@ Public Class frmexportncd
         MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & _Description, +vbInformation, "ผลการส่งออก")
     End Sub
     Public Sub ShowPcuCode()
-        Dim u As String = db.f & "/loadpcucode"
+        Dim u As String = db.server_url & "/loadpcucode"
         Dim reqpcucode As WebRequest = WebRequest.Create(u)
         reqpcucode.Method = "GET"
         reqpcucode.ContentType = "application/json"

@@ -14,7 +14,7 @@ Public Class frmexportpcc
     ''' is read but not used.
     ''' </summary>
     Public Sub createtablepcc()
-        Dim url As String = f + "/createtablepcc"
+        Dim url As String = server_url + "/createtablepcc"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -28,7 +28,7 @@ Public Class frmexportpcc
         inserttablepcc(user_token, pcu_code)
     End Sub
     Public Sub inserttablepcc(userid As String, pcucode As String)
-        Dim url As String = f + "/inserttablepcc"
+        Dim url As String = server_url + "/inserttablepcc"
         ' Both dates use the en-US culture so the year is Gregorian whatever the machine culture
         ' is. For example, a Thai Buddhist calendar would give a year 543 higher than 2020-01-15.
         Dim d1 As String = dtpStr.Value.ToString("yyyy-MM-dd", New CultureInfo("en-US"))
@@ -77,7 +77,7 @@ Public Class frmexportpcc
         updatetablek()
         updatetablena()
         If (pcucode = "admin") Then
-            ' ShowPcc joins these four fragments after f, which gives a URL like
+            ' ShowPcc joins these four fragments after server_url, which gives a URL like
             ' "/showpcc?strdate=2020-01-15&stpdate=2020-01-31&userid=...&pcucode=...". Admin
             ' requests use the showpccadmin route instead.
             ShowPcc("/showpccadmin?strdate=" + d1.ToString, "&stpdate=" + d2.ToString, "&userid=" + pPcucode, "&pcucode=" + pPcucode)
@@ -93,7 +93,7 @@ Public Class frmexportpcc
     ''' error status.
     ''' </summary>
     Public Sub updatetablegap()
-        Dim url As String = f + "/updatetablegap"
+        Dim url As String = server_url + "/updatetablegap"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -106,7 +106,7 @@ Public Class frmexportpcc
         response.Close()
     End Sub
     Public Sub updatetablek()
-        Dim url As String = f + "/updatetablek"
+        Dim url As String = server_url + "/updatetablek"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -119,7 +119,7 @@ Public Class frmexportpcc
         response.Close()
     End Sub
     Public Sub updatetablena()
-        Dim url As String = f + "/updatetablena"
+        Dim url As String = server_url + "/updatetablena"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -132,7 +132,7 @@ Public Class frmexportpcc
         response.Close()
     End Sub
     Public Sub updatetablecl()
-        Dim url As String = f + "/updatetablecl"
+        Dim url As String = server_url + "/updatetablecl"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -145,7 +145,7 @@ Public Class frmexportpcc
         response.Close()
     End Sub
     Public Sub updatetableco2()
-        Dim url As String = f + "/updatetableco2"
+        Dim url As String = server_url + "/updatetableco2"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -158,7 +158,7 @@ Public Class frmexportpcc
         response.Close()
     End Sub
     Public Sub updatetablefbs()
-        Dim url As String = f + "/updatetablefbs"
+        Dim url As String = server_url + "/updatetablefbs"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -171,7 +171,7 @@ Public Class frmexportpcc
         response.Close()
     End Sub
     Public Sub updatetableuric()
-        Dim url As String = f + "/updatetableuric"
+        Dim url As String = server_url + "/updatetableuric"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -184,7 +184,7 @@ Public Class frmexportpcc
         response.Close()
     End Sub
     Public Sub updatetablehba1cpcc()
-        Dim url As String = f + "/updatetablehba1cpcc"
+        Dim url As String = server_url + "/updatetablehba1cpcc"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -197,7 +197,7 @@ Public Class frmexportpcc
         response.Close()
     End Sub
     Public Sub updatetabletgpcc()
-        Dim url As String = f + "/updatetabletgpcc"
+        Dim url As String = server_url + "/updatetabletgpcc"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -210,7 +210,7 @@ Public Class frmexportpcc
         response.Close()
     End Sub
     Public Sub updatetablecr()
-        Dim url As String = f + "/updatetablecr"
+        Dim url As String = server_url + "/updatetablecr"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -223,7 +223,7 @@ Public Class frmexportpcc
         response.Close()
     End Sub
     Public Sub updatetablehchol()
-        Dim url As String = f + "/updatetablehchol"
+        Dim url As String = server_url + "/updatetablehchol"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -236,7 +236,7 @@ Public Class frmexportpcc
         response.Close()
     End Sub
     Public Sub updatetablelchol()
-        Dim url As String = f + "/updatetablelchol"
+        Dim url As String = server_url + "/updatetablelchol"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -249,7 +249,7 @@ Public Class frmexportpcc
         response.Close()
     End Sub
     Public Sub updatetabletchol()
-        Dim url As String = f + "/updatetabletchol"
+        Dim url As String = server_url + "/updatetabletchol"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -262,7 +262,7 @@ Public Class frmexportpcc
         response.Close()
     End Sub
     Public Sub ShowPcc(strdate As String, stpdate As String, userid As String, pcucode As String)
-        Dim url As String = f + strdate + stpdate + userid + pcucode
+        Dim url As String = server_url + strdate + stpdate + userid + pcucode
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"
@@ -294,7 +294,7 @@ Public Class frmexportpcc
         End Try
     End Sub
     Public Sub deletetablepcc()
-        Dim url As String = f + "/deletetablepcc"
+        Dim url As String = server_url + "/deletetablepcc"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
         request.ContentType = "application/json"
@@ -334,7 +334,7 @@ Public Class frmexportpcc
         End Try
     End Sub
     Public Sub ShowPcuCode()
-        Dim url As String = f + "/loadpcucode"
+        Dim url As String = server_url + "/loadpcucode"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"

@@ -12,7 +12,7 @@ Public Class frmexportstool
     ''' This sends a POST with no body, then starts the insert, show and delete steps.
     ''' </summary>
     Sub createtablestool(ByVal purl As String)
-        Dim linkname = db.f & purl
+        Dim linkname = db.server_url & purl
         Dim request As WebRequest = WebRequest.Create(linkname)
         request.Method = "POST"
 
@@ -39,7 +39,7 @@ Public Class frmexportstool
     End Sub
 
     Sub inserttablestool(ByVal userid As String, ByVal pcucode As String)
-        Dim linkname = db.f & "/inserttablestool"
+        Dim linkname = db.server_url & "/inserttablestool"
 
         Dim datestr As String
         ' Dates are written with the en-US culture so the year stays Gregorian. Under a Thai
@@ -104,7 +104,7 @@ Public Class frmexportstool
 
 
     Sub updatetablestool()
-        Dim linkname = db.f & "/updatetablestool"
+        Dim linkname = db.server_url & "/updatetablestool"
         Dim request As WebRequest = WebRequest.Create(linkname)
         request.Method = "POST"
 
@@ -125,7 +125,7 @@ Public Class frmexportstool
     End Sub
 
     Sub deletetablestool()
-        Dim linkname = db.f & "/deletetablestool"
+        Dim linkname = db.server_url & "/deletetablestool"
 
         Dim request As WebRequest = WebRequest.Create(linkname)
         request.Method = "POST"
@@ -145,10 +145,10 @@ Public Class frmexportstool
     End Sub
 
     ''' <summary>
-    ''' The pieces are appended directly after db.f with no separator.
+    ''' The pieces are appended directly after db.server_url with no separator.
     ''' </summary>
     Sub ShowStool(ByVal strdate As String, ByVal stpdate As String, ByVal userid As String, ByVal pcucode As String)
-        Dim linkname = db.f & strdate & stpdate & userid & pcucode
+        Dim linkname = db.server_url & strdate & stpdate & userid & pcucode
 
         Dim request As WebRequest = WebRequest.Create(linkname)
         request.Method = "GET"
@@ -203,7 +203,7 @@ Public Class frmexportstool
     End Sub
 
     Sub ShowPcuCode()
-        Dim linkname = db.f & "/loadpcucode"
+        Dim linkname = db.server_url & "/loadpcucode"
 
         Dim request As WebRequest = WebRequest.Create(linkname)
         request.Method = "GET"

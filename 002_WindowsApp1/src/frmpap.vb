@@ -34,7 +34,7 @@ Public Class frmpap
     Dim pvn As String
     Public Sub ShowPerson(pmedthod As String, recurl As String)
 
-        Dim url = f & recurl & pmedthod
+        Dim url = server_url & recurl & pmedthod
 
         Dim httpreq = CType(WebRequest.Create(url), HttpWebRequest)
 
@@ -109,7 +109,7 @@ Public Class frmpap
         ButtonX2.Enabled = False
     End Sub
     Public Sub ListLab(recurl As String, pmedthod As String, pcucode As String)
-        Dim url = f & recurl & pmedthod & pcucode
+        Dim url = server_url & recurl & pmedthod & pcucode
 
         Dim httpreq = CType(WebRequest.Create(url), HttpWebRequest)
 
@@ -199,7 +199,7 @@ Public Class frmpap
     End Sub
     Public Sub SearchLab(pmedthod As String, recurl As String, typelab As String)
 
-        Dim url = f & recurl & pmedthod & typelab
+        Dim url = server_url & recurl & pmedthod & typelab
 
         Dim httpreq = CType(WebRequest.Create(url), HttpWebRequest)
 
@@ -303,7 +303,7 @@ Public Class frmpap
         ' is left on for this grid. If only the placeholder exists, nothing is posted, but the
         ' visit is still updated below.
         For i = 0 To DataGridViewX3.Rows.Count - 2
-            Dim urls = f & "/registerlbbk"
+            Dim urls = server_url & "/registerlbbk"
 
             Dim httpreq = CType(WebRequest.Create(urls), HttpWebRequest)
             httpreq.Method = WebRequestMethods.Http.Post
@@ -356,7 +356,7 @@ Public Class frmpap
         txtSearchHn.Focus()
     End Sub
     Public Sub UpdateOvstLabType()
-        Dim urls = f & "/updatelabtype"
+        Dim urls = server_url & "/updatelabtype"
 
         Dim httpreq = CType(WebRequest.Create(urls), HttpWebRequest)
 

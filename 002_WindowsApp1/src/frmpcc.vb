@@ -38,7 +38,7 @@ Public Class frmpcc
     ''' order.
     ''' </summary>
     Sub ShowPerson(ByVal pmedthod As String, ByVal recurl As String)
-        Dim recurls As String = db.f & recurl & pmedthod
+        Dim recurls As String = db.server_url & recurl & pmedthod
         Dim request As System.Net.WebRequest = request.Create(recurls)
         request.Method = "GET"
         request.ContentType = "application/json"
@@ -114,7 +114,7 @@ Public Class frmpcc
     End Sub
 
     Sub ListLab(ByVal recurl As String, ByVal pmedthod As String, ByVal pcucode As String)
-        Dim recurls As String = db.f & recurl & pmedthod & pcucode
+        Dim recurls As String = db.server_url & recurl & pmedthod & pcucode
         Dim request As System.Net.WebRequest = request.Create(recurls)
         request.Method = "GET"
         request.ContentType = "application/json"
@@ -205,7 +205,7 @@ Public Class frmpcc
         End If
     End Sub
     Sub SearchLab(ByVal pmedthod As String, ByVal recurl As String, ByVal typelab As String)
-        Dim recurls As String = db.f & recurl & pmedthod & typelab
+        Dim recurls As String = db.server_url & recurl & pmedthod & typelab
         Dim request As System.Net.WebRequest = request.Create(recurls)
         request.Method = "GET"
         request.ContentType = "application/json"
@@ -307,7 +307,7 @@ Public Class frmpcc
         For i = 0 To DataGridViewX3.Rows.Count - 2
             ' One POST is sent per test. If a call throws partway, the earlier tests stay
             ' registered, and the visit update and form reset do not run.
-            Dim recurls As String = db.f & "/registerlbbk"
+            Dim recurls As String = db.server_url & "/registerlbbk"
             Dim request As System.Net.WebRequest = request.Create(recurls)
             request.Method = "POST"
 
@@ -370,7 +370,7 @@ Public Class frmpcc
     End Sub
     Sub UpdateOvstLabType()
 
-        Dim recurls As String = db.f & "/updatelabtype"
+        Dim recurls As String = db.server_url & "/updatelabtype"
         Dim request As System.Net.WebRequest = request.Create(recurls)
         request.Method = "POST"
 

@@ -22,7 +22,7 @@ Public Class frmShowLab
     End Sub
     Public Sub GetVisitLab(hn As String)
 
-        Dim link As String = db.f & "/getvisitlab?hn=" + hn
+        Dim link As String = db.server_url & "/getvisitlab?hn=" + hn
         Dim request As WebRequest = WebRequest.Create(link)
         request.Method = "GET"
         request.ContentType = "application/json"
@@ -98,7 +98,7 @@ Public Class frmShowLab
 
     Public Sub GetVisitLabDetail(ln As String)
 
-        Dim link As String = db.f & "/getvisitlabdetail?ln=" + ln
+        Dim link As String = db.server_url & "/getvisitlabdetail?ln=" + ln
         Dim request As WebRequest = WebRequest.Create(link)
         request.Method = "GET"
         request.ContentType = "application/json"

@@ -215,7 +215,7 @@ Public Class ReportTests
     Public Sub ReportsShowTheErrorWhenTheServerIsDown()
         Dim shown = Sub(main As frmMain, item As ToolStripMenuItem)
                         Dim f = Open(Of Form)(main, item)
-                        db.f = "http://localhost:1"
+                        db.server_url = "http://localhost:1"
                         Try
                             Assert.Single(Boxes(Sub() Find(Of Button)(f, "ButtonX1").PerformClick()))
                             Assert.False(Find(Of Button)(f, "ButtonX2").Visible)

@@ -261,7 +261,7 @@ Public Class SendLabTests
             Assert.Empty(Enter(frm.txtSearchCid, "3410100555552"))
             HistoryShows(frm.DataGridViewX2, vn)
             ' An unreachable server gives the not-found message.
-            db.f = "http://localhost:1"
+            db.server_url = "http://localhost:1"
             Assert.Equal({"ไม่พบข้อมูล : 000105 ที่ค้นหากรุณาลงทะเบียน"}, Enter(frm.txtSearchHn, "000105"))
             db.Connectserver()
         End Using
@@ -284,7 +284,7 @@ Public Class SendLabTests
             Assert.Empty(Enter(frm.txtSearchHn, hn))
             HistoryShows(frm.DataGridViewX2, vn)
             ' An unreachable server gives the not-found message.
-            db.f = "http://localhost:1"
+            db.server_url = "http://localhost:1"
             Assert.Equal({"ไม่พบข้อมูล : " & hn & " ที่ค้นหากรุณาลงทะเบียน"}, Enter(frm.txtSearchHn, hn))
             db.Connectserver()
         End Using

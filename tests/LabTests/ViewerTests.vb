@@ -29,7 +29,7 @@ Public Class ViewerTests
             Press(grid, "Down")
             Assert.Equal(hct & " HCT 36", shown())
             ' With the server unreachable, clicking an order leaves the viewer open.
-            pcc.db.f = "http://localhost:1"
+            pcc.db.server_url = "http://localhost:1"
             ClickCell(grid, 1, 0)
             pcc.db.Connectserver()
             Press(grid, "Escape")
