@@ -2,7 +2,6 @@ Imports Newtonsoft.Json
 Imports System.Net
 Imports System.IO
 Imports System.Globalization
-Imports MySql.Data.MySqlClient
 Public Class frmExportData
     Dim pFiles As String
     Dim _curCulture As CultureInfo

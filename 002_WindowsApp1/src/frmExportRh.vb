@@ -3,7 +3,6 @@ Imports System.Net
 
 Imports System.Security.Cryptography
 Imports System.Globalization
-Imports MySql.Data.MySqlClient
 Imports Newtonsoft.Json
 Imports DevComponents.DotNetBar
 Imports DevComponents.DotNetBar.Controls

@@ -2,7 +2,6 @@ Imports System.IO
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
 Imports System.Net
-Imports MySql.Data.MySqlClient
 Imports System.Windows.Forms
 Imports System.Data.Odbc
 Public Class frmLogin

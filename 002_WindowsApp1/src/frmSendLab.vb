@@ -5,7 +5,6 @@ Imports Microsoft.VisualBasic.CompilerServices
 Imports Microsoft.VisualBasic.Strings
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
-Imports MySql.Data.MySqlClient
 Public Class frmSendLab
     ''' <summary>
     ''' ShowPerson sets these, and ButtonX1_Click, UpdateOvst and UpdateOvstLabType read them.

@@ -1,4 +1,3 @@
-Imports MySql.Data.MySqlClient
 Imports System
 Imports System.IO
 Imports System.Net

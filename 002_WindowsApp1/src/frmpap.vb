@@ -1,4 +1,3 @@
-Imports MySql.Data.MySqlClient
 Imports Newtonsoft.Json
 Imports System.Net
 Imports System.IO

@@ -39,7 +39,7 @@ Public Class frmpcc
     ''' </summary>
     Sub ShowPerson(ByVal pmedthod As String, ByVal recurl As String)
         Dim recurls As String = db.server_url & recurl & pmedthod
-        Dim request As System.Net.WebRequest = request.Create(recurls)
+        Dim request As System.Net.WebRequest = WebRequest.Create(recurls)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
@@ -115,7 +115,7 @@ Public Class frmpcc
 
     Sub ListLab(ByVal recurl As String, ByVal pmedthod As String, ByVal pcucode As String)
         Dim recurls As String = db.server_url & recurl & pmedthod & pcucode
-        Dim request As System.Net.WebRequest = request.Create(recurls)
+        Dim request As System.Net.WebRequest = WebRequest.Create(recurls)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
@@ -206,7 +206,7 @@ Public Class frmpcc
     End Sub
     Sub SearchLab(ByVal pmedthod As String, ByVal recurl As String, ByVal typelab As String)
         Dim recurls As String = db.server_url & recurl & pmedthod & typelab
-        Dim request As System.Net.WebRequest = request.Create(recurls)
+        Dim request As System.Net.WebRequest = WebRequest.Create(recurls)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
@@ -308,7 +308,7 @@ Public Class frmpcc
             ' One POST is sent per test. If a call throws partway, the earlier tests stay
             ' registered, and the visit update and form reset do not run.
             Dim recurls As String = db.server_url & "/registerlbbk"
-            Dim request As System.Net.WebRequest = request.Create(recurls)
+            Dim request As System.Net.WebRequest = WebRequest.Create(recurls)
             request.Method = "POST"
 
 
@@ -371,7 +371,7 @@ Public Class frmpcc
     Sub UpdateOvstLabType()
 
         Dim recurls As String = db.server_url & "/updatelabtype"
-        Dim request As System.Net.WebRequest = request.Create(recurls)
+        Dim request As System.Net.WebRequest = WebRequest.Create(recurls)
         request.Method = "POST"
 
         Dim labtype As String = "p"
