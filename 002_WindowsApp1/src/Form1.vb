@@ -192,7 +192,7 @@ Public Class Form1
     End Sub
 
     Private Sub txtSearchHn_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtSearchHn.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             If txtSearchHn.Text = "" Then
                 txtSearchCid.Focus()
             Else
@@ -423,7 +423,7 @@ Public Class Form1
     End Sub
 
     Private Sub txtSearchCid_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtSearchCid.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             ' Enter on an empty ID box moves focus back to the HN box instead of searching.
             If txtSearchCid.Text = "" Then
                 txtSearchHn.Focus()

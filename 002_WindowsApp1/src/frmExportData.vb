@@ -24,7 +24,7 @@ Public Class frmExportData
         response.Close()
         ' The body must be a JSON array of objects with labname and labcode fields; labcode
         ' becomes the SelectedValue read in ButtonX1_Click.
-        Dim dt = (CType(JsonConvert.DeserializeObject(paramList, (GetType(DataTable))), DataTable))
+        Dim dt = CType(JsonConvert.DeserializeObject(paramList, GetType(DataTable)), DataTable)
         Try
             ComboBoxEx1.DataSource = dt
             ComboBoxEx1.DisplayMember = "labname"
@@ -150,7 +150,7 @@ Public Class frmExportData
             Dim reader As StreamReader = New StreamReader(response.GetResponseStream())
             Dim paramList As String = reader.ReadToEnd()
             response.Close()
-            Dim dt = (CType(JsonConvert.DeserializeObject(paramList, (GetType(DataTable))), DataTable))
+            Dim dt = CType(JsonConvert.DeserializeObject(paramList, GetType(DataTable)), DataTable)
             ' The export button is shown only when rows came back, so ExportExcel never runs on an
             ' empty grid. A failed request or JSON that does not parse as a table empties the grid,
             ' hides the button and shows the error.
@@ -178,7 +178,7 @@ Public Class frmExportData
         Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
         Dim reader As StreamReader = New StreamReader(response.GetResponseStream())
         Dim paramList As String = reader.ReadToEnd()
-        Dim dt = (CType(JsonConvert.DeserializeObject(paramList, (GetType(DataTable))), DataTable))
+        Dim dt = CType(JsonConvert.DeserializeObject(paramList, GetType(DataTable)), DataTable)
         Try
             ' Keeps the first cell of the first row; an empty or unparsable result leaves pFiles
             ' unchanged.

@@ -25,9 +25,9 @@ Public Class frmExportRh
         If pcucode = "admin" Then
             ' For administrators the selected unit code is sent as both userid and pcucode; other
             ' users send their own token and unit.
-            ShowGetRh("/showrh?strdate=" & str_Strdate.ToString, "&stpdate=" & str_Stpdate.ToString, "&userid=" & pPcucode, "&pcucode=" & pPcucode)
+            ShowGetRh("/showrh?strdate=" & str_Strdate, "&stpdate=" & str_Stpdate, "&userid=" & pPcucode, "&pcucode=" & pPcucode)
         Else
-            ShowGetRh("/showrh?strdate=" & str_Strdate.ToString, "&stpdate=" & str_Stpdate.ToString, "&userid=" & db.user_token, "&pcucode=" & db.pcu_code)
+            ShowGetRh("/showrh?strdate=" & str_Strdate, "&stpdate=" & str_Stpdate, "&userid=" & db.user_token, "&pcucode=" & db.pcu_code)
         End If
 
     End Sub

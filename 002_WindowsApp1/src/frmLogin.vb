@@ -93,7 +93,7 @@ Public Class frmLogin
     End Sub
 
     Private Sub txtUsername_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtUsername.KeyPress
-        If (Asc(e.KeyChar) = 13) Then
+        If (Asc(e.KeyChar) = Keys.Enter) Then
             txtPassword.Focus()
         End If
     End Sub
@@ -103,7 +103,7 @@ Public Class frmLogin
     End Sub
 
     Private Sub txtPassword_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPassword.KeyPress
-        If (Asc(e.KeyChar) = 13) Then
+        If (Asc(e.KeyChar) = Keys.Enter) Then
             btnOK.Focus()
         End If
     End Sub

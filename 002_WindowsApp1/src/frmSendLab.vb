@@ -414,10 +414,10 @@ Public Class frmSendLab
             ' one more lab. After a Columns.Clear it recreates the two columns.
             .ColumnCount = 2
             .Columns(0).HeaderText = "รหัส"
-            .Columns(0).Width = "50"
+            .Columns(0).Width = 50
 
             .Columns(1).HeaderText = "ชื่อตัวอย่าง"
-            .Columns(1).Width = "150"
+            .Columns(1).Width = 150
             Dim row0 As String() = {labcode, lname}
 
             .Rows.Add(row0)

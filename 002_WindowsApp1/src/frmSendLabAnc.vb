@@ -350,8 +350,8 @@ Public Class frmSendLabAnc
                 Dim url As String = server_url & "/registerlbbk"
                 request = WebRequest.Create(url)
                 request.Method = "POST"
-                labcode = (DataGridViewX3.Rows(i).Cells(0).Value)
-                labname = (DataGridViewX3.Rows(i).Cells(1).Value)
+                labcode = DataGridViewX3.Rows(i).Cells(0).Value
+                labname = DataGridViewX3.Rows(i).Cells(1).Value
                 Dim xpostData As String = """labcode"":""" & labcode & """,""vn"":""" & pvn & """,""reportby"":""" & "" & """,""requestby"":""" & pcu_name & """,""vstdttm"":""" & pDateTime & """,""c2automate"":""" & "" & """,""hn"":""" & txtHn.Text & """,""an"":""" & "0" & """,""senddate"":""" & senddate & """,""sendtime"":""" & sendtime & """,""srvtime"":""" & "0" & """,""pttype"":""" & pttypeid & """,""hcode"":""" & "" & """,""approve"":""" & "" & """,""lcomment"":""" & "" & """,""labcomment"":""" & "" & """,""labgroup"":""" & "1" & """,""pdffile"":""" & "" & """,""acceptby"":""" & "" & """,""accepttime"":""" & "" & """"
 
                 Dim postData As String = xpostData
@@ -418,9 +418,9 @@ Public Class frmSendLabAnc
     End Sub
 
     Private Sub txtSearchHn_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtSearchHn.KeyPress
-        ' 13 is Enter. A blank HN moves focus to the ID box, and a blank ID moves it back, so
-        ' Enter alternates between the two search fields.
-        If Asc(e.KeyChar) = 13 Then
+        ' A blank HN moves focus to the ID box, and a blank ID moves it back, so Enter alternates
+        ' between the two search fields.
+        If Asc(e.KeyChar) = Keys.Enter Then
             If txtSearchHn.Text = "" Then
                 txtSearchCid.Focus()
             Else
@@ -435,7 +435,7 @@ Public Class frmSendLabAnc
     End Sub
 
     Private Sub txtSearchLab_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtSearchLab.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             SearchLab(txtSearchLab.Text, "/labname?labname=", "&typelab=1")
         End If
     End Sub
@@ -459,9 +459,9 @@ Public Class frmSendLabAnc
                     ' each double-click appends one more pick instead of replacing the list.
                     .ColumnCount = 2
                     .Columns(0).HeaderText = "รหัส"
-                    .Columns(0).Width = "50"
+                    .Columns(0).Width = 50
                     .Columns(1).HeaderText = "ชื่อตัวอย่าง"
-                    .Columns(1).Width = "150"
+                    .Columns(1).Width = 150
                     Dim row As String() = New String() {labcode, labname}
                     .Rows.Add(row)
                 End With
@@ -483,7 +483,7 @@ Public Class frmSendLabAnc
     ''' until a test or routine is chosen.
     ''' </summary>
     Private Sub TextBoxX4_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TextBoxX4.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             If TextBoxX4.Text = "" Then
                 MsgBox("กรุณากรอกอายุครรภ์", vbInformation, "ผิดพลาด")
             Else
@@ -587,7 +587,7 @@ Public Class frmSendLabAnc
     End Sub
 
     Private Sub txtSearchCid_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtSearchCid.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             If txtSearchCid.Text = "" Then
                 txtSearchHn.Focus()
             Else
@@ -598,9 +598,9 @@ Public Class frmSendLabAnc
     End Sub
 
     Private Sub frmSendLabAnc_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MyBase.KeyPress
-        ' 27 is Escape. This form-level handler sees keys typed in any control only because
-        ' KeyPreview is True in the designer.
-        If Asc(e.KeyChar) = 27 Then
+        ' This form-level handler sees keys typed in any control only because KeyPreview is True
+        ' in the designer.
+        If Asc(e.KeyChar) = Keys.Escape Then
             Dim opt As DialogResult
             opt = MessageBox.Show("ต้องการยกเลิกใช่หรือไม่", "ยืนยัน", MessageBoxButtons.YesNo)
             If opt = DialogResult.Yes Then

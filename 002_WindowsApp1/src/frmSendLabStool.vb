@@ -220,10 +220,10 @@ Public Class frmSendLabStool
             With DataGridViewX3
                 .ColumnCount = 2
                 .Columns(0).HeaderText = "รหัส"
-                .Columns(0).Width = CType("50", Integer)
+                .Columns(0).Width = 50
 
                 .Columns(1).HeaderText = "ชื่อตัวอย่าง"
-                .Columns(1).Width = CType("150", Integer)
+                .Columns(1).Width = 150
 
                 Dim row() As String = {c1, c2}
                 .Rows.Add(row)

@@ -266,9 +266,9 @@ Public Class frmexportanc
         ' the body are the unit picked in the combo box, so the report is built for that unit
         ' rather than for the admin account.
         If pcucode = "admin" Then
-            JSONdata = "{""userid"":""" & pPcucode & """,""pcucode"":""" & pPcucode & """,""datestr"":""" & strdate.ToString() & """,""datestp"":""" & stpdate.ToString() & """}"
+            JSONdata = "{""userid"":""" & pPcucode & """,""pcucode"":""" & pPcucode & """,""datestr"":""" & strdate & """,""datestp"":""" & stpdate & """}"
         Else
-            JSONdata = "{""userid"":""" & userid & """,""pcucode"":""" & db.pcu_code & """,""datestr"":""" & strdate.ToString() & """,""datestp"":""" & stpdate.ToString() & """}"
+            JSONdata = "{""userid"":""" & userid & """,""pcucode"":""" & db.pcu_code & """,""datestr"":""" & strdate & """,""datestp"":""" & stpdate & """}"
         End If
         Dim byteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(JSONdata)
 
@@ -309,9 +309,9 @@ Public Class frmexportanc
         If pcucode = "admin" Then
             ' The four parts are joined unchanged, so only the first part carries the "?". An
             ' example result is /showanc?strdate=2020-01-01&stpdate=2020-01-31&userid=X&pcucode=X.
-            ShowAnc("/showanc?strdate=" & strdate.ToString(), "&stpdate=" & stpdate.ToString(), "&userid=" & pPcucode, "&pcucode=" & pPcucode)
+            ShowAnc("/showanc?strdate=" & strdate, "&stpdate=" & stpdate, "&userid=" & pPcucode, "&pcucode=" & pPcucode)
         Else
-            ShowAnc("/showanc?strdate=" & strdate.ToString(), "&stpdate=" & stpdate.ToString(), "&userid=" & db.user_token, "&pcucode=" & db.pcu_code)
+            ShowAnc("/showanc?strdate=" & strdate, "&stpdate=" & stpdate, "&userid=" & db.user_token, "&pcucode=" & db.pcu_code)
         End If
 
         ' The delete runs only after ShowAnc has copied the rows into a local DataTable bound to

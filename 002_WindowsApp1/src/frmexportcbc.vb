@@ -16,9 +16,9 @@ Public Class frmexportcbc
         If db.pcu_code = "admin" Then
             ' Each argument already carries its own "?" or "&" prefix, so the parts must stay in
             ' this order. The admin query sends no user or unit, so it is not limited to one unit.
-            ShowCBCPccAdmin("/showcbcpccadmin?strdate=" + strDateS.ToString, "&stpdate=" + strStp.ToString)
+            ShowCBCPccAdmin("/showcbcpccadmin?strdate=" + strDateS, "&stpdate=" + strStp)
         Else
-            ShowCBCPcc("/showcbcpcc?strdate=" + strDateS.ToString, "&stpdate=" + strStp.ToString, "&userid=" + db.user_token, "&pcucode=" + db.pcu_code)
+            ShowCBCPcc("/showcbcpcc?strdate=" + strDateS, "&stpdate=" + strStp, "&userid=" + db.user_token, "&pcucode=" + db.pcu_code)
         End If
     End Sub
     Dim pPcucode As String
@@ -33,7 +33,7 @@ Public Class frmexportcbc
         Try
             ' GetResponse throws WebException on a non-success status. It is inside the Try.
             Dim response As WebResponse = request.GetResponse()
-            Console.WriteLine((DirectCast(response, HttpWebResponse)).StatusDescription)
+            Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
             Dim dataStream As Stream = response.GetResponseStream()
             Dim reader As New StreamReader(dataStream)
             Dim responseFromServer As String = reader.ReadToEnd()
@@ -68,7 +68,7 @@ Public Class frmexportcbc
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
         Try
             Dim response As WebResponse = request.GetResponse()
-            Console.WriteLine((DirectCast(response, HttpWebResponse)).StatusDescription)
+            Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
             Dim dataStream As Stream = response.GetResponseStream()
             Dim reader As New StreamReader(dataStream)
             Dim responseFromServer As String = reader.ReadToEnd()
@@ -105,7 +105,7 @@ Public Class frmexportcbc
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
         Dim response As WebResponse = request.GetResponse()
-        Console.WriteLine((DirectCast(response, HttpWebResponse)).StatusDescription)
+        Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServer As String = reader.ReadToEnd()

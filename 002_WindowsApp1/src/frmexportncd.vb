@@ -15,7 +15,7 @@ Public Class frmexportncd
         req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
         Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine((DirectCast(response_createTablencd, HttpWebResponse)).StatusDescription)
+        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
 
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
@@ -33,7 +33,7 @@ Public Class frmexportncd
         req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
         Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine((DirectCast(response_createTablencd, HttpWebResponse)).StatusDescription)
+        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
 
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
@@ -50,7 +50,7 @@ Public Class frmexportncd
         req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
         Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine((DirectCast(response_createTablencd, HttpWebResponse)).StatusDescription)
+        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
 
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
@@ -67,7 +67,7 @@ Public Class frmexportncd
         req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
         Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine((DirectCast(response_createTablencd, HttpWebResponse)).StatusDescription)
+        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
 
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
@@ -84,7 +84,7 @@ Public Class frmexportncd
         req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
         Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine((DirectCast(response_createTablencd, HttpWebResponse)).StatusDescription)
+        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
 
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
@@ -101,7 +101,7 @@ Public Class frmexportncd
         req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
         Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine((DirectCast(response_createTablencd, HttpWebResponse)).StatusDescription)
+        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
 
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
@@ -118,7 +118,7 @@ Public Class frmexportncd
         req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
         Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine((DirectCast(response_createTablencd, HttpWebResponse)).StatusDescription)
+        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
 
         Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
 
@@ -139,9 +139,9 @@ Public Class frmexportncd
         ' An administrator account sends the unit picked in the combo as both userid and pcucode;
         ' other accounts send their own token and unit code.
         If pcucode = "admin" Then
-            stdJson = "{""userid"":""" & pPcucode & """,""pcucode"":""" & pPcucode & """,""datestr"":""" & datestr.ToString & """,""datestp"":""" & datestp.ToString & """}"
+            stdJson = "{""userid"":""" & pPcucode & """,""pcucode"":""" & pPcucode & """,""datestr"":""" & datestr & """,""datestp"":""" & datestp & """}"
         Else
-            stdJson = "{""userid"":""" & userid & """,""pcucode"":""" & db.pcu_code & """,""datestr"":""" & datestr.ToString & """,""datestp"":""" & datestp.ToString & """}"
+            stdJson = "{""userid"":""" & userid & """,""pcucode"":""" & db.pcu_code & """,""datestr"":""" & datestr & """,""datestp"":""" & datestp & """}"
         End If
         Dim byteArray As Byte() = Encoding.UTF8.GetBytes(stdJson)
         req.ContentType = "application/json"
@@ -154,7 +154,7 @@ Public Class frmexportncd
         ' run the five updates, read the rows into the grid, then delete. Any exception along the
         ' way stops the chain, and the click handler shows it and runs deletetablencd.
         Dim response As WebResponse = req.GetResponse()
-        Console.WriteLine((DirectCast(response, HttpWebResponse)).StatusDescription)
+        Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
         dataStream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServer As String = reader.ReadToEnd()
@@ -165,9 +165,9 @@ Public Class frmexportncd
         updatetablehba1c()
         updatetablegfr()
         If pcucode = "admin" Then
-            ShowNcd("/showncd?strdate=" & datestr.ToString, "&stpdate=" & datestp.ToString, "&userid=" & pPcucode, "&pcucode=" & pPcucode)
+            ShowNcd("/showncd?strdate=" & datestr, "&stpdate=" & datestp, "&userid=" & pPcucode, "&pcucode=" & pPcucode)
         Else
-            ShowNcd("/showncd?strdate=" & datestr.ToString, "&stpdate=" & datestp.ToString, "&userid=" & db.user_token, "&pcucode=" & db.pcu_code)
+            ShowNcd("/showncd?strdate=" & datestr, "&stpdate=" & datestp, "&userid=" & db.user_token, "&pcucode=" & db.pcu_code)
 
         End If
         ' Deletion runs only after ShowNcd has read the rows, so the grid keeps the data that the
@@ -187,7 +187,7 @@ Public Class frmexportncd
         reqremedicine.ContentType = "application/json"
         reqremedicine.Headers.Add("Authorization", "Bearer " + db.jwt_token)
         Dim responseremedicine As WebResponse = reqremedicine.GetResponse()
-        Console.WriteLine((DirectCast(responseremedicine, HttpWebResponse)).StatusDescription)
+        Console.WriteLine(DirectCast(responseremedicine, HttpWebResponse).StatusDescription)
         Dim srremedicine As New StreamReader(responseremedicine.GetResponseStream())
         Dim resultremedicine As String = srremedicine.ReadToEnd()
         responseremedicine.Close()
@@ -298,7 +298,7 @@ Public Class frmexportncd
             workBoot.Close()
             excelApp.Quit()
         End Try
-        MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & _Description, +vbInformation, "ผลการส่งออก")
+        MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & _Description, vbInformation, "ผลการส่งออก")
     End Sub
     Public Sub ShowPcuCode()
         Dim u As String = db.server_url & "/loadpcucode"
@@ -307,7 +307,7 @@ Public Class frmexportncd
         reqpcucode.ContentType = "application/json"
         reqpcucode.Headers.Add("Authorization", "Bearer " + db.jwt_token)
         Dim responsepcucode As WebResponse = reqpcucode.GetResponse()
-        Console.WriteLine((DirectCast(responsepcucode, HttpWebResponse)).StatusDescription)
+        Console.WriteLine(DirectCast(responsepcucode, HttpWebResponse).StatusDescription)
         Dim srpcucode As New StreamReader(responsepcucode.GetResponseStream())
         Dim resultpcucode As String = srpcucode.ReadToEnd()
         responsepcucode.Close()

@@ -40,9 +40,9 @@ Public Class frmexportpcc
         ' ComboBoxEx1 (pPcucode) is sent as both userid and pcucode. The other branch reads
         ' pcu_code directly, and createtablepcc passes that same value.
         If (pcucode = "admin") Then
-            postData = "{""userid"":""" & pPcucode & """,""pcucode"":""" & pPcucode & """,""datestr"":""" & d1.ToString & """,""datestp"":""" & d2.ToString & """}"
+            postData = "{""userid"":""" & pPcucode & """,""pcucode"":""" & pPcucode & """,""datestr"":""" & d1 & """,""datestp"":""" & d2 & """}"
         Else
-            postData = "{""userid"":""" & userid & """,""pcucode"":""" & pcu_code & """,""datestr"":""" & d1.ToString & """,""datestp"":""" & d2.ToString & """}"
+            postData = "{""userid"":""" & userid & """,""pcucode"":""" & pcu_code & """,""datestr"":""" & d1 & """,""datestp"":""" & d2 & """}"
         End If
 
         Dim byteArray As Byte() = Encoding.UTF8.GetBytes(postData)
@@ -80,9 +80,9 @@ Public Class frmexportpcc
             ' ShowPcc joins these four fragments after server_url, which gives a URL like
             ' "/showpcc?strdate=2020-01-15&stpdate=2020-01-31&userid=...&pcucode=...". Admin
             ' requests use the showpccadmin route instead.
-            ShowPcc("/showpccadmin?strdate=" + d1.ToString, "&stpdate=" + d2.ToString, "&userid=" + pPcucode, "&pcucode=" + pPcucode)
+            ShowPcc("/showpccadmin?strdate=" + d1, "&stpdate=" + d2, "&userid=" + pPcucode, "&pcucode=" + pPcucode)
         Else
-            ShowPcc("/showpcc?strdate=" + d1.ToString, "&stpdate=" + d2.ToString, "&userid=" + user_token, "&pcucode=" + pcu_code)
+            ShowPcc("/showpcc?strdate=" + d1, "&stpdate=" + d2, "&userid=" + user_token, "&pcucode=" + pcu_code)
         End If
 
         deletetablepcc()
@@ -405,7 +405,6 @@ Public Class frmexportpcc
                 ' Item takes the column first, then the row.
                 sheet.Cells(i + 2, j + 1).Value = DataGridViewX1.Item(j, i).Value
                 j = j + 1
-                Continue While
             End While
 
         Next

@@ -56,9 +56,9 @@ Public Class frmexportstool
         ' For admin, the chosen unit code goes in as both userid and pcucode. pPcucode is read
         ' from the combo on each click of ButtonX1.
         If (pcucode = "admin") Then
-            datastring = "{""userid"":""" & pPcucode & """,""pcucode"":""" & pPcucode & """,""datestr"":""" & datestr.ToString() & """,""datestp"":""" & datestop.ToString() & """}"
+            datastring = "{""userid"":""" & pPcucode & """,""pcucode"":""" & pPcucode & """,""datestr"":""" & datestr & """,""datestp"":""" & datestop & """}"
         Else
-            datastring = "{""userid"":""" & userid & """,""pcucode"":""" & db.pcu_code & """,""datestr"":""" & datestr.ToString() & """,""datestp"":""" & datestop.ToString() & """}"
+            datastring = "{""userid"":""" & userid & """,""pcucode"":""" & db.pcu_code & """,""datestr"":""" & datestr & """,""datestp"":""" & datestop & """}"
         End If
 
         Dim _accesstokenHex As CultureInfo = Globalization.CultureInfo.GetCultureInfo("en-US")
@@ -93,9 +93,9 @@ Public Class frmexportstool
             ' Each argument already carries its own "?" or "&" prefix, and ShowStool joins them in
             ' this order. An example is
             ' /showstool?strdate=2020-01-01&stpdate=2020-01-31&userid=X&pcucode=X.
-            ShowStool("/showstool?strdate=" & datestr.ToString(), "&stpdate=" & datestop.ToString(), "&userid=" & pPcucode, "&pcucode=" & pPcucode)
+            ShowStool("/showstool?strdate=" & datestr, "&stpdate=" & datestop, "&userid=" & pPcucode, "&pcucode=" & pPcucode)
         Else
-            ShowStool("/showstool?strdate=" & datestr.ToString(), "&stpdate=" & datestop.ToString(), "&userid=" & db.user_token, "&pcucode=" & db.pcu_code)
+            ShowStool("/showstool?strdate=" & datestr, "&stpdate=" & datestop, "&userid=" & db.user_token, "&pcucode=" & db.pcu_code)
         End If
 
         ' The delete runs only after ShowStool has returned.

@@ -14,8 +14,8 @@ Public Class frmpap
     End Sub
 
     Private Sub txtSearchHn_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtSearchHn.KeyPress
-        ' 13 is Enter. An empty box moves focus to the ID search instead of querying.
-        If Asc(e.KeyChar) = 13 Then
+        ' An empty box moves focus to the ID search instead of querying.
+        If Asc(e.KeyChar) = Keys.Enter Then
             If txtSearchHn.Text = "" Then
                 txtSearchCid.Focus()
             Else
@@ -153,7 +153,7 @@ Public Class frmpap
 
     Private Sub txtSearchCid_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtSearchCid.KeyPress
         ' With an empty box, Enter moves focus back to the hospital-number search.
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             If txtSearchCid.Text = "" Then
                 txtSearchHn.Focus()
             Else
@@ -163,8 +163,8 @@ Public Class frmpap
     End Sub
 
     Private Sub frmpap_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MyBase.KeyPress
-        ' 27 is Escape. KeyPreview on the form lets it catch the key whichever control has focus.
-        If Asc(e.KeyChar) = 27 Then
+        ' KeyPreview on the form lets it catch the key whichever control has focus.
+        If Asc(e.KeyChar) = Keys.Escape Then
             Dim button As DialogResult = MessageBox.Show("ต้องการยกเลิกใช่หรือไม่", "ยืนยัน", MessageBoxButtons.YesNo)
             If button = DialogResult.Yes Then
                 ClearData()
@@ -192,7 +192,7 @@ Public Class frmpap
     End Sub
 
     Private Sub txtSearchLab_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtSearchLab.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             SearchLab(txtSearchLab.Text, "/labname?labname=", "&typelab=3")
         End If
     End Sub
@@ -273,9 +273,9 @@ Public Class frmpap
             .ColumnCount = 2
 
             .Columns(0).HeaderText = "รหัส"
-            .Columns(0).Width = "50"
+            .Columns(0).Width = 50
             .Columns(1).HeaderText = "ชื่อตัวอย่าง"
-            .Columns(1).Width = "150"
+            .Columns(1).Width = 150
 
             Dim row = New String() {labcode, labname}
             .Rows.Add(row)

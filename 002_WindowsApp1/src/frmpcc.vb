@@ -24,7 +24,7 @@ Public Class frmpcc
     ''' </summary>
     Private Sub txtSearchHn_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSearchHn.KeyPress
         'ตรวจสอบว่ามีการกดปุ่ม Enter หรือไม่
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             If txtSearchHn.Text = "" Then
                 txtSearchCid.Focus()
             Else
@@ -156,7 +156,7 @@ Public Class frmpcc
 
     Private Sub txtSearchCid_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSearchCid.KeyPress
         'ตรวจสอบว่ามีการกดปุ่ม Enter หรือไม่
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             If txtSearchCid.Text = "" Then
                 txtSearchHn.Focus()
             Else
@@ -167,9 +167,8 @@ Public Class frmpcc
     End Sub
 
     Private Sub frmpcc_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
-        ' 27 is Escape. KeyPreview is True in the designer, so the form gets this key before the
-        ' focused control.
-        If Asc(e.KeyChar) = 27 Then
+        ' KeyPreview is True in the designer, so the form gets this key before the focused control.
+        If Asc(e.KeyChar) = Keys.Escape Then
             Dim dr As DialogResult
             dr = MessageBox.Show("ต้องการยกเลิกใช่หรือไม่", "ยืนยัน", MessageBoxButtons.YesNo)
             If dr = DialogResult.Yes Then
@@ -198,7 +197,7 @@ Public Class frmpcc
 
     Private Sub txtSearchLab_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSearchLab.KeyPress
         'ตรวจสอบว่ามีการกดปุ่ม Enter หรือไม่
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             ' The suffix typelab=p matches the labtype "p" that UpdateOvstLabType writes.
             SearchLab(txtSearchLab.Text, "/labname?labname=", "&typelab=p")
 
@@ -272,9 +271,9 @@ Public Class frmpcc
 
 
                     .Columns(0).HeaderText = "รหัส"
-                    .Columns(0).Width = "50"
+                    .Columns(0).Width = 50
                     .Columns(1).HeaderText = "ชื่อตัวอย่าง"
-                    .Columns(1).Width = "150"
+                    .Columns(1).Width = 150
 
                     Dim row_data_list As String() = {code, desc}
                     ' There is no duplicate check. Double-clicking the same test twice adds two
