@@ -140,8 +140,6 @@ Public Class Form1
     End Sub
 
     Public Sub genToken()
-        Dim repath As String
-
         Dim uri As String
         uri = server_url + "/login"
         Dim req As WebRequest = WebRequest.Create(uri)
@@ -172,9 +170,7 @@ Public Class Form1
         Dim responseStr As String = reader.ReadToEnd()
 
 
-        repath = responseStr
-
-        Dim root As JObject = JObject.Parse(repath)
+        Dim root As JObject = JObject.Parse(responseStr)
         Dim ok As String = root.SelectToken("token")
         If ok = "" Then
             MsgBox("Login Failed", MsgBoxStyle.Critical, "Alert")
@@ -244,14 +240,10 @@ Public Class Form1
         Dim responseStr As String = reader.ReadToEnd()
         response.Close()
 
-        Dim reCard As String
-
-
-        reCard = responseStr
         Dim root As JObject = JObject.Parse(responseStr)
         ' A JSON boolean true converts to the string "True", so this matches it; a missing "ok"
         ' gives Nothing and takes the failure branch.
-        Dim ok As String = JObject.Parse(reCard)("ok")
+        Dim ok As String = root("ok")
 
         If ok = "True" Then
             ' showVN must run first: it fills pvn, phn and the other fields that registerLabLink
@@ -370,11 +362,8 @@ Public Class Form1
         Dim responseStr As String = reader.ReadToEnd()
 
 
-        Dim reCard As String
-
-        reCard = responseStr
         Dim root As JObject = JObject.Parse(responseStr)
-        Dim ok As String = JObject.Parse(reCard)("ok")
+        Dim ok As String = root("ok")
     End Sub
 
     ''' <summary>

@@ -27,9 +27,7 @@ Public Class frmListTest
         Dim reader = New StreamReader(response.GetResponseStream())
         Dim cv = reader.ReadToEnd
         response.Close()
-        Dim convert_to_json = JsonConvert.DeserializeObject(cv, GetType(DataTable))
-        Dim tb1 As DataTable
-        tb1 = TryCast(convert_to_json, DataTable)
+        Dim tb1 As DataTable = TryCast(JsonConvert.DeserializeObject(cv, GetType(DataTable)), DataTable)
         Try
             If tb1.Rows.Count > 0 Then
                 ComboBoxEx1.DataSource = tb1
@@ -63,9 +61,7 @@ Public Class frmListTest
             Dim reader = New StreamReader(response.GetResponseStream())
             Dim cv = reader.ReadToEnd
             response.Close()
-            Dim convert_to_json = JsonConvert.DeserializeObject(cv, GetType(DataTable))
-            Dim tb1 As DataTable
-            tb1 = TryCast(convert_to_json, DataTable)
+            Dim tb1 As DataTable = TryCast(JsonConvert.DeserializeObject(cv, GetType(DataTable)), DataTable)
             ' An empty result clears the grid and hides the export button, so export is offered
             ' only when rows are loaded. A failed request or a null table does the same and shows
             ' the error.

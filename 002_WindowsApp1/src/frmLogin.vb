@@ -7,19 +7,12 @@ Imports System.Data.Odbc
 Public Class frmLogin
     Dim version As String
     Private Sub frmLogin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim appName As String
-        If My.Application.Info.Title <> "" Then
-            appName = My.Application.Info.Title
-        Else
-            appName = System.IO.Path.GetFileNameWithoutExtension(My.Application.Info.AssemblyName)
-        End If
         db.Connectserver()
     End Sub
     Public Sub genToken()
         Dim purl As String = db.server_url & "/login"
 
 
-        Dim strResult As String
         Dim request As WebRequest = WebRequest.Create(purl)
         request.Method = "POST"
         Dim jstring As String = "{""username"":" & JsonConvert.SerializeObject(Me.txtUsername.Text) & ",""password"":" & JsonConvert.SerializeObject(Me.txtPassword.Text) & "}"
@@ -36,9 +29,7 @@ Public Class frmLogin
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServer As String = reader.ReadToEnd()
 
-        strResult = responseFromServer
-
-        Dim jsonObject As JObject = JObject.Parse(strResult)
+        Dim jsonObject As JObject = JObject.Parse(responseFromServer)
         Dim jw_token As String = jsonObject.SelectToken("token")
         If jw_token = "" Then
             MsgBox("Login Failed", MsgBoxStyle.Critical, "Alert")
@@ -61,17 +52,11 @@ Public Class frmLogin
                     End
                 Else
 
-                    Dim fms As New frmMain
-
-
                     Me.MdiParent.MainMenuStrip.Enabled = True
                     Me.Close()
 
                 End If
             Else
-                Dim fms As New frmMain
-
-
                 Me.MdiParent.MainMenuStrip.Enabled = True
                 Me.Close()
 

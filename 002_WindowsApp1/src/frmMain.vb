@@ -157,10 +157,6 @@ Public Class frmMain
         If Not db.pcu_code = "admin" Then
             MsgBox("เมนูนี้เฉพาะผู้ดูและระบบเท่านั้น", vbCritical, "ผิดพลาด")
             ' The open screens stay as they were.
-            Dim frmdata As New frmListTest
-            frmdata.MdiParent = Me
-            frmdata.WindowState = FormWindowState.Maximized
-            frmdata.Close()
         Else
 
             ' Open screens are closed only after the check passes, which keeps the one-screen rule

@@ -129,7 +129,6 @@ Public Class frmSendLab
     ''' for later requests.
     ''' </summary>
     Sub genToken()
-        Dim resulttext As String
         Dim requrl As String = db.server_url + "/login"
         Dim signin As System.Net.WebRequest
         Dim response As System.Net.WebResponse
@@ -155,10 +154,7 @@ Public Class frmSendLab
         reader = New System.IO.StreamReader(datastream)
         Dim responseFromServer As String = reader.ReadToEnd
 
-        resulttext = responseFromServer
-
-
-        Dim obj As JObject = JObject.Parse(resulttext)
+        Dim obj As JObject = JObject.Parse(responseFromServer)
         Dim access_token As String = obj.SelectToken("token")
 
         ' SelectToken returns Nothing when there is no "token" key. In VB a Nothing string equals

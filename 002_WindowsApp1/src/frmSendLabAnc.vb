@@ -106,7 +106,6 @@ Public Class frmSendLabAnc
     ''' this form sends.
     ''' </summary>
     Sub genToken()
-        Dim read As String
         Dim url As String = server_url & "/login"
         Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "POST"
@@ -123,8 +122,7 @@ Public Class frmSendLabAnc
         dataStream = response.GetResponseStream()
         Dim reader As New IO.StreamReader(dataStream)
         Dim responseFromServer As String = reader.ReadToEnd
-        read = responseFromServer
-        Dim jres As JObject = JObject.Parse(read)
+        Dim jres As JObject = JObject.Parse(responseFromServer)
         Dim tp_tk As String = jres.SelectToken("token")
         ' SelectToken returns Nothing when the key is absent, and VB treats Nothing as equal to
         ' "". A missing token and an empty one both show the failure box. jwt_token keeps its
@@ -352,9 +350,7 @@ Public Class frmSendLabAnc
                 request.Method = "POST"
                 labcode = DataGridViewX3.Rows(i).Cells(0).Value
                 labname = DataGridViewX3.Rows(i).Cells(1).Value
-                Dim xpostData As String = """labcode"":""" & labcode & """,""vn"":""" & pvn & """,""reportby"":""" & "" & """,""requestby"":""" & pcu_name & """,""vstdttm"":""" & pDateTime & """,""c2automate"":""" & "" & """,""hn"":""" & txtHn.Text & """,""an"":""" & "0" & """,""senddate"":""" & senddate & """,""sendtime"":""" & sendtime & """,""srvtime"":""" & "0" & """,""pttype"":""" & pttypeid & """,""hcode"":""" & "" & """,""approve"":""" & "" & """,""lcomment"":""" & "" & """,""labcomment"":""" & "" & """,""labgroup"":""" & "1" & """,""pdffile"":""" & "" & """,""acceptby"":""" & "" & """,""accepttime"":""" & "" & """"
-
-                Dim postData As String = xpostData
+                Dim postData As String = """labcode"":""" & labcode & """,""vn"":""" & pvn & """,""reportby"":""" & "" & """,""requestby"":""" & pcu_name & """,""vstdttm"":""" & pDateTime & """,""c2automate"":""" & "" & """,""hn"":""" & txtHn.Text & """,""an"":""" & "0" & """,""senddate"":""" & senddate & """,""sendtime"":""" & sendtime & """,""srvtime"":""" & "0" & """,""pttype"":""" & pttypeid & """,""hcode"":""" & "" & """,""approve"":""" & "" & """,""lcomment"":""" & "" & """,""labcomment"":""" & "" & """,""labgroup"":""" & "1" & """,""pdffile"":""" & "" & """,""acceptby"":""" & "" & """,""accepttime"":""" & "" & """"
                 postData = "{" + postData + "}"
                 Dim byteArray As Byte() = System.Text.Encoding.UTF8.GetBytes(postData)
                 request.ContentType = "application/json"

@@ -16,9 +16,6 @@ Public Class frmexportstool
         Dim request As WebRequest = WebRequest.Create(linkname)
         request.Method = "POST"
 
-        Dim _accesstokenHex As CultureInfo = Globalization.CultureInfo.GetCultureInfo("en-US")
-        Dim accesstokenHex As String = db.jwt_token
-
         request.ContentType = "application/json; "
         request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
@@ -60,9 +57,6 @@ Public Class frmexportstool
         Else
             datastring = "{""userid"":""" & userid & """,""pcucode"":""" & db.pcu_code & """,""datestr"":""" & datestr & """,""datestp"":""" & datestop & """}"
         End If
-
-        Dim _accesstokenHex As CultureInfo = Globalization.CultureInfo.GetCultureInfo("en-US")
-        Dim accesstokenHex As String = db.jwt_token
 
         'run utf8
         Dim byteArray As Byte() = System.Text.Encoding.UTF8.GetBytes(datastring)
@@ -108,9 +102,6 @@ Public Class frmexportstool
         Dim request As WebRequest = WebRequest.Create(linkname)
         request.Method = "POST"
 
-        Dim _accesstokenHex As CultureInfo = Globalization.CultureInfo.GetCultureInfo("en-US")
-        Dim accesstokenHex As String = db.jwt_token
-
         request.ContentType = "application/json; "
         request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
@@ -129,9 +120,6 @@ Public Class frmexportstool
 
         Dim request As WebRequest = WebRequest.Create(linkname)
         request.Method = "POST"
-
-        Dim _accesstokenHex As CultureInfo = Globalization.CultureInfo.GetCultureInfo("en-US")
-        Dim accesstokenHex As String = db.jwt_token
 
         request.ContentType = "application/json; "
         request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
@@ -152,10 +140,6 @@ Public Class frmexportstool
 
         Dim request As WebRequest = WebRequest.Create(linkname)
         request.Method = "GET"
-
-
-        Dim _accesstokenHex As CultureInfo = Globalization.CultureInfo.GetCultureInfo("en-US")
-        Dim accesstokenHex As String = db.jwt_token
 
         request.ContentType = "application/json; "
         request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
@@ -207,10 +191,6 @@ Public Class frmexportstool
 
         Dim request As WebRequest = WebRequest.Create(linkname)
         request.Method = "GET"
-
-
-        Dim _accesstokenHex As CultureInfo = Globalization.CultureInfo.GetCultureInfo("en-US")
-        Dim accesstokenHex As String = db.jwt_token
 
         request.ContentType = "application/json; "
         request.Headers.Add("Authorization", "Bearer " + db.jwt_token)

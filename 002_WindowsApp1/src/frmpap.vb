@@ -51,8 +51,7 @@ Public Class frmpap
             Dim sr = New StreamReader(httpxx.GetResponseStream())
             Dim responseText = sr.ReadToEnd()
             ' The body must be a JSON array of flat objects to become a DataTable.
-            Dim viruses = JsonConvert.DeserializeObject(responseText, GetType(DataTable))
-            Dim dt As DataTable = TryCast(viruses, DataTable)
+            Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseText, GetType(DataTable)), DataTable)
 
 
             ' Columns are read by position, so the service's column order is a contract. No rows, a
@@ -122,8 +121,7 @@ Public Class frmpap
         Console.WriteLine(CType(httpxx, HttpWebResponse).StatusDescription)
         Dim sr = New StreamReader(httpxx.GetResponseStream())
         Dim responseText = sr.ReadToEnd()
-        Dim viruses = JsonConvert.DeserializeObject(responseText, GetType(DataTable))
-        Dim dt As DataTable = TryCast(viruses, DataTable)
+        Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseText, GetType(DataTable)), DataTable)
 
 
         Try
@@ -212,8 +210,7 @@ Public Class frmpap
         Console.WriteLine(CType(httpxx, HttpWebResponse).StatusDescription)
         Dim sr = New StreamReader(httpxx.GetResponseStream())
         Dim responseText = sr.ReadToEnd()
-        Dim viruses = JsonConvert.DeserializeObject(responseText, GetType(DataTable))
-        Dim dt As DataTable = TryCast(viruses, DataTable)
+        Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseText, GetType(DataTable)), DataTable)
 
 
         Try
