@@ -17,9 +17,9 @@ Public Class Form1
     ''' Looks up one patient and fills the screen from the first returned row. Columns are read by
     ''' position, so a change in the API's column order puts values in the wrong boxes.
     ''' </summary>
-    Public Sub ShowPerson(ByVal pmedthod As String, ByVal recurl As String)
+    Public Sub ShowPerson(ByVal pvalue As String, ByVal recurl As String)
 
-        Dim url As String = server_url + recurl + pmedthod
+        Dim url As String = server_url + recurl + pvalue
         Dim req As WebRequest = WebRequest.Create(url)
 
         req.Method = "GET"
@@ -51,7 +51,7 @@ Public Class Form1
             ButtonX1.Focus()
 
         Catch ex As Exception
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
             ClearData()
         End Try
 
@@ -274,9 +274,9 @@ Public Class Form1
     ''' Finds the visit just registered and keeps its fields for the follow-up requests. savetime is
     ''' cleared first because the loop below appends to it.
     ''' </summary>
-    Public Sub showVN(pmedthod As String, pdatettm As String)
+    Public Sub showVN(pvalue As String, pdatettm As String)
         savetime = ""
-        Dim url As String = server_url + "/personovsthn?hn=" + pmedthod + "&vstdttm=" + pdatettm
+        Dim url As String = server_url + "/personovsthn?hn=" + pvalue + "&vstdttm=" + pdatettm
 
         Dim req As WebRequest = WebRequest.Create(url)
 
@@ -319,7 +319,7 @@ Public Class Form1
 
 
         Catch ex As Exception
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหากรุณาลงทะเบียน", MsgBoxStyle.Critical, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหากรุณาลงทะเบียน", MsgBoxStyle.Critical, "ผลการค้นหา")
             pvn = ""
             ClearData()
         End Try

@@ -20,11 +20,11 @@ Public Class frmExportData
         Dim response As WebResponse = request.GetResponse()
         Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
         Dim reader As StreamReader = New StreamReader(response.GetResponseStream())
-        Dim paramList As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
         ' The body must be a JSON array of objects with labname and labcode fields; labcode
         ' becomes the SelectedValue read in ButtonX1_Click.
-        Dim dt = CType(JsonConvert.DeserializeObject(paramList, GetType(DataTable)), DataTable)
+        Dim dt = CType(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
         Try
             ComboBoxEx1.DataSource = dt
             ComboBoxEx1.DisplayMember = "labname"
@@ -87,48 +87,48 @@ Public Class frmExportData
         ' 2563 for 2020.
         dateStr = dtpStr.Value.ToString("yyyy-MM-dd", New CultureInfo("en-US"))
         dateStp = dtpStp.Value.ToString("yyyy-MM-dd", New CultureInfo("en-US"))
-        Dim str As String
-        str = ComboBoxEx1.SelectedValue
+        Dim labcode As String
+        labcode = ComboBoxEx1.SelectedValue
         ' Codes are the labcode values from LoadLabName and are compared as text, so leading zeros
         ' matter ("039" is not "39"). A code not listed here sends no request and leaves the grid
         ' as it was.
-        If str = "222" Then
-            ' ReportBun joins its arguments with nothing in between, so each part carries its own
+        If labcode = "222" Then
+            ' ShowReport joins its arguments with nothing in between, so each part carries its own
             ' "?" or "&". Example:
             ' "/labreporttg?strdate=2020-01-01&stpdate=2020-01-31&userid=...&pcucode=...".
-            ReportBun("/labreportbun?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
+            ShowReport("/labreportbun?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
             ' Set after the query so the export file is named after the lab whose results are in
             ' the grid.
             labname = ComboBoxEx1.Text
-        ElseIf str = "039" Then
-            ReportBun("/labreporttg?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
+        ElseIf labcode = "039" Then
+            ShowReport("/labreporttg?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
             labname = ComboBoxEx1.Text
-        ElseIf str = "037" Then
-            ReportBun("/labreportldl?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
+        ElseIf labcode = "037" Then
+            ShowReport("/labreportldl?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
             labname = ComboBoxEx1.Text
-        ElseIf str = "002" Then 'HCT
-            ReportBun("/labreporthct?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
+        ElseIf labcode = "002" Then 'HCT
+            ShowReport("/labreporthct?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
             labname = ComboBoxEx1.Text
-        ElseIf str = "229" Then 'MCV
-            ReportBun("/labreportmcv?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
+        ElseIf labcode = "229" Then 'MCV
+            ShowReport("/labreportmcv?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
             labname = ComboBoxEx1.Text
-        ElseIf str = "126" Then
-            ReportBun("/labreportdcip?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
+        ElseIf labcode = "126" Then
+            ShowReport("/labreportdcip?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
             labname = ComboBoxEx1.Text
-        ElseIf str = "076" Then 'ABO
-            ReportBun("/labreportabo?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
+        ElseIf labcode = "076" Then 'ABO
+            ShowReport("/labreportabo?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
             labname = ComboBoxEx1.Text
-        ElseIf str = "077" Then 'RH
-            ReportBun("/labreportrh?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
+        ElseIf labcode = "077" Then 'RH
+            ShowReport("/labreportrh?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
             labname = ComboBoxEx1.Text
-        ElseIf str = "070" Then 'AG
-            ReportBun("/labreportag?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
+        ElseIf labcode = "070" Then 'AG
+            ShowReport("/labreportag?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
             labname = ComboBoxEx1.Text
-        ElseIf str = "061" Then 'VDRL
-            ReportBun("/labreportvdrl?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
+        ElseIf labcode = "061" Then 'VDRL
+            ShowReport("/labreportvdrl?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
             labname = ComboBoxEx1.Text
-        ElseIf str = "225" Then
-            ReportBun("/labreporthba?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
+        ElseIf labcode = "225" Then
+            ShowReport("/labreporthba?strdate=", dateStr, "&stpdate=" & dateStp, "&userid=" & user_token, "&pcucode=" & pcu_code)
             labname = ComboBoxEx1.Text
         End If
     End Sub
@@ -136,7 +136,7 @@ Public Class frmExportData
     Private Sub ButtonX2_Click(sender As Object, e As EventArgs) Handles ButtonX2.Click
         ExportExcel()
     End Sub
-    Sub ReportBun(ByVal purl As String, ByVal strdate As String, ByVal stpdate As String, ByVal userid As String, ByVal pcucode As String)
+    Sub ShowReport(ByVal purl As String, ByVal strdate As String, ByVal stpdate As String, ByVal userid As String, ByVal pcucode As String)
         Dim sUrl As String
         sUrl = server_url & purl & strdate & stpdate & userid & pcucode
         Dim request As WebRequest = WebRequest.Create(sUrl)
@@ -148,9 +148,9 @@ Public Class frmExportData
             Dim response As WebResponse = request.GetResponse()
             Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
             Dim reader As StreamReader = New StreamReader(response.GetResponseStream())
-            Dim paramList As String = reader.ReadToEnd()
+            Dim responseFromServer As String = reader.ReadToEnd()
             response.Close()
-            Dim dt = CType(JsonConvert.DeserializeObject(paramList, GetType(DataTable)), DataTable)
+            Dim dt = CType(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
             ' The export button is shown only when rows came back, so ExportExcel never runs on an
             ' empty grid. A failed request or JSON that does not parse as a table empties the grid,
             ' hides the button and shows the error.
@@ -177,8 +177,8 @@ Public Class frmExportData
         Dim response As WebResponse = request.GetResponse()
         Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
         Dim reader As StreamReader = New StreamReader(response.GetResponseStream())
-        Dim paramList As String = reader.ReadToEnd()
-        Dim dt = CType(JsonConvert.DeserializeObject(paramList, GetType(DataTable)), DataTable)
+        Dim responseFromServer As String = reader.ReadToEnd()
+        Dim dt = CType(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
         Try
             ' Keeps the first cell of the first row; an empty or unparsable result leaves pFiles
             ' unchanged.

@@ -95,8 +95,8 @@ Public Class frmListSend
         _curCulture = Globalization.CultureInfo.GetCultureInfo("en-US")
         ' The timestamp gives each export its own file, e.g.
         ' C:\ExportLab\listsend20200115143005.xlsx. Two exports in the same second share a name.
-        Dim Filename As String = DateTime.Now.ToString("yyyyMMddHHmmss")
-        Dim path As String = "C:\ExportLab\listsend" & Filename & ".xlsx"
+        Dim timestamp As String = DateTime.Now.ToString("yyyyMMddHHmmss")
+        Dim path As String = "C:\ExportLab\listsend" & timestamp & ".xlsx"
 
         Dim oXL As Microsoft.Office.Interop.Excel.ApplicationClass = Nothing
         Try
@@ -116,10 +116,10 @@ Public Class frmListSend
 
             Dim ColCount As Integer = DataGridViewX1.Columns.Count  'หาจำนวนคอลัมที่จะต้องกำหนดชื่อ
 
-            For Each Joe In DataGridViewX1.Columns    ' สร้าง Loop ตามจำนวนคอลัมของ datatable
-                'กำหนดค่า ชื่อ คอลัมที่บรรทัดแรกจากซ้ายไปขวา (Joe.Index+1) คือ คำสั่งเลื่อน เวียน จาก 0 ไป 1 แล้ว 2,3,4 ตามลำดับ ทำให้เซลร์ใน บรรทัดแรก ได้ชื่อคอลัมน์
+            For Each column In DataGridViewX1.Columns    ' สร้าง Loop ตามจำนวนคอลัมของ datatable
+                'กำหนดค่า ชื่อ คอลัมที่บรรทัดแรกจากซ้ายไปขวา (column.Index+1) คือ คำสั่งเลื่อน เวียน จาก 0 ไป 1 แล้ว 2,3,4 ตามลำดับ ทำให้เซลร์ใน บรรทัดแรก ได้ชื่อคอลัมน์
 
-                Sh.Cells(1, Joe.Index + 1).Value = Joe.Name
+                Sh.Cells(1, column.Index + 1).Value = column.Name
             Next
 
             ' Row 1 holds headers, so grid row i goes to Excel row i+2. AllowUserToAddRows is

@@ -25,9 +25,9 @@ Public Class frmListTest
         Dim response = request.GetResponse()
         Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
         Dim reader = New StreamReader(response.GetResponseStream())
-        Dim cv = reader.ReadToEnd
+        Dim responseFromServer = reader.ReadToEnd
         response.Close()
-        Dim tb1 As DataTable = TryCast(JsonConvert.DeserializeObject(cv, GetType(DataTable)), DataTable)
+        Dim tb1 As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
         Try
             If tb1.Rows.Count > 0 Then
                 ComboBoxEx1.DataSource = tb1
@@ -42,11 +42,11 @@ Public Class frmListTest
     End Sub
     Private Sub ButtonX1_Click(sender As Object, e As EventArgs) Handles ButtonX1.Click
         ' The fixed en-US culture keeps the year Gregorian whatever the machine's culture is.
-        Dim frmMM = dtpStr.Value.ToString("yyyy-MM-dd", New CultureInfo("en-US"))
-        Dim toDD = dtpStp.Value.ToString("yyyy-MM-dd", New CultureInfo("en-US"))
+        Dim strDate = dtpStr.Value.ToString("yyyy-MM-dd", New CultureInfo("en-US"))
+        Dim stpDate = dtpStp.Value.ToString("yyyy-MM-dd", New CultureInfo("en-US"))
         ' The two arguments are URL fragments joined in order after db.server_url, e.g.
         ' "/labreporttest?strdate=2020-01-01" + "&stpdate=2020-01-31".
-        ShowTest("/labreporttest?strdate=" + frmMM, "&stpdate=" + toDD)
+        ShowTest("/labreporttest?strdate=" + strDate, "&stpdate=" + stpDate)
     End Sub
     Public Sub ShowTest(strdate As String, stpdate As String)
         Dim api_url As String = db.server_url + strdate + stpdate
@@ -59,9 +59,9 @@ Public Class frmListTest
             Dim response = request.GetResponse()
             Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
             Dim reader = New StreamReader(response.GetResponseStream())
-            Dim cv = reader.ReadToEnd
+            Dim responseFromServer = reader.ReadToEnd
             response.Close()
-            Dim tb1 As DataTable = TryCast(JsonConvert.DeserializeObject(cv, GetType(DataTable)), DataTable)
+            Dim tb1 As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
             ' An empty result clears the grid and hides the export button, so export is offered
             ' only when rows are loaded. A failed request or a null table does the same and shows
             ' the error.
@@ -85,7 +85,7 @@ Public Class frmListTest
         _curCulture = CultureInfo.GetCultureInfo("en-US")
         ' The timestamp is to the second, so two exports in the same second share one path.
         Dim strDateNow As String = DateTime.Now.ToString("yyyyMMddHHmmss")
-        Dim ex As String = "C:\ExportLab\TestAll" & strDateNow & ".xlsx"
+        Dim fileName As String = "C:\ExportLab\TestAll" & strDateNow & ".xlsx"
         Dim m_objExcel As Excel.Application = Nothing
         Try
             m_objExcel = New Excel.ApplicationClass()
@@ -98,8 +98,8 @@ Public Class frmListTest
         End If
         Dim obj As Object
         obj = System.Reflection.Missing.Value
-        Dim workbooks As Excel.Workbook = m_objExcel.Workbooks.Add(obj)
-        Dim sheet As Excel.Worksheet = CType(workbooks.Sheets("sheet1"), Excel.Worksheet)
+        Dim workbook As Excel.Workbook = m_objExcel.Workbooks.Add(obj)
+        Dim sheet As Excel.Worksheet = CType(workbook.Sheets("sheet1"), Excel.Worksheet)
         Dim colCount As Integer = DataGridViewX1.Columns.Count
         For Each column In DataGridViewX1.Columns
             sheet.Cells(1, column.Index + 1).Value = column.Name
@@ -117,14 +117,14 @@ Public Class frmListTest
         ' Excel's SaveAs does not create C:\ExportLab, so the folder is created first.
         Try
             My.Computer.FileSystem.CreateDirectory("C:\ExportLab")
-            workbooks.SaveAs(ex)
+            workbook.SaveAs(fileName)
         Catch err As Exception
             MsgBox("ส่งออกไม่สำเร็จ " & err.Message, MsgBoxStyle.Critical, "ผลการส่งออก")
             Exit Sub
         Finally
-            workbooks.Close()
+            workbook.Close()
             m_objExcel.Quit()
         End Try
-        MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & ex, MsgBoxStyle.Information, "ผลการส่งออก")
+        MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & fileName, MsgBoxStyle.Information, "ผลการส่งออก")
     End Sub
 End Class

@@ -41,7 +41,7 @@ Public Class frmLogin
 
             Call GetPcuCode("/pcucode?userid=", Me.txtUsername.Text)
 
-            Call GetVerSion()
+            Call GetVersion()
             If My.Application.Info.Version.ToString <> version Then
                 Dim myButtonResult As System.Windows.Forms.DialogResult
                 myButtonResult = MessageBox.Show("โปรแกรมมีเวอร์ชั่นที่ใหม่กว่า กด Yes ถ้าต้องการอัปเดต",
@@ -96,11 +96,11 @@ Public Class frmLogin
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         End
     End Sub
-    Sub GetPcuCode(ByVal purl As String, ByVal pcucode As String)
+    Sub GetPcuCode(ByVal purl As String, ByVal userid As String)
 
 
-        Dim af As String = db.server_url & purl & pcucode
-        Dim request As WebRequest = WebRequest.Create(af)
+        Dim url As String = db.server_url & purl & userid
+        Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
@@ -126,9 +126,9 @@ Public Class frmLogin
 
         End Try
     End Sub
-    Sub GetVerSion()
-        Dim af As String = db.server_url & "/loadversion"
-        Dim request As WebRequest = WebRequest.Create(af)
+    Sub GetVersion()
+        Dim url As String = db.server_url & "/loadversion"
+        Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)

@@ -12,14 +12,14 @@ Public Class frmSendLab
     ''' succeeds.
     ''' </summary>
     Dim pttypeid, pday, pDateTime, pvn As String
-    Sub ShowPerson(pmedthod As String, recurl As String)
-        Dim eresponse As System.IO.StreamReader
+    Sub ShowPerson(pvalue As String, recurl As String)
+        Dim reader As System.IO.StreamReader
         Dim resulttext As String
         Dim strData As System.Data.DataTable
         Dim valuerequest As System.Net.WebRequest
         ' recurl must end with its query key and "=", because the value is appended directly after
         ' it.
-        Dim uri As String = db.server_url + recurl + pmedthod
+        Dim uri As String = db.server_url + recurl + pvalue
         valuerequest = System.Net.WebRequest.Create(uri)
         valuerequest.Method = "GET"
         valuerequest.ContentType = "application/json"
@@ -31,8 +31,8 @@ Public Class frmSendLab
         Try
             getresponse = valuerequest.GetResponse()
             Console.WriteLine(CType(getresponse, System.Net.HttpWebResponse).StatusDescription)
-            eresponse = New System.IO.StreamReader(getresponse.GetResponseStream())
-            resulttext = eresponse.ReadToEnd()
+            reader = New System.IO.StreamReader(getresponse.GetResponseStream())
+            resulttext = reader.ReadToEnd()
             getresponse.Close()
             strData = TryCast(JsonConvert.DeserializeObject(resulttext, GetType(DataTable)), DataTable)
 
@@ -59,7 +59,7 @@ Public Class frmSendLab
             ' History is queried with the found patient's HN and this unit's pcu_code.
             ListLab("/listsendlab?hn=", txtHn.Text, "&pcucode=" & db.pcu_code)
         Catch ex As Exception
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหากรุณาลงทะเบียน", MsgBoxStyle.Critical, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหากรุณาลงทะเบียน", MsgBoxStyle.Critical, "ผลการค้นหา")
             ClearData()
 
         End Try
@@ -170,14 +170,14 @@ Public Class frmSendLab
         response.Close()
     End Sub
 
-    Sub SearchLabRoutein(pmedthod As String, recurl As String)
-        Dim eresponse As System.IO.StreamReader
+    Sub SearchLabRoutein(recurl As String, pvalue As String)
+        Dim reader As System.IO.StreamReader
         Dim resulttext As String
         Dim strData As System.Data.DataTable
         Dim valuerequest As System.Net.WebRequest
         ' Here the first argument is the path with its query key and the second is the value, the
         ' opposite of the other lookups.
-        Dim uri As String = db.server_url + pmedthod + recurl
+        Dim uri As String = db.server_url + recurl + pvalue
 
         valuerequest = System.Net.WebRequest.Create(uri)
         valuerequest.Method = "GET"
@@ -186,8 +186,8 @@ Public Class frmSendLab
         Dim getresponse As System.Net.WebResponse
         getresponse = valuerequest.GetResponse()
         Console.WriteLine(CType(getresponse, System.Net.HttpWebResponse).StatusDescription)
-        eresponse = New System.IO.StreamReader(getresponse.GetResponseStream())
-        resulttext = eresponse.ReadToEnd()
+        reader = New System.IO.StreamReader(getresponse.GetResponseStream())
+        resulttext = reader.ReadToEnd()
         getresponse.Close()
         strData = TryCast(JsonConvert.DeserializeObject(resulttext, GetType(DataTable)), DataTable)
 
@@ -213,24 +213,24 @@ Public Class frmSendLab
                 ButtonX2.Enabled = True
                 ButtonX1.Focus()
             Else
-                MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
+                MsgBox("ไม่พบข้อมูล : " & recurl & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
                 DataGridViewX3.Visible = False
                 txtSearchLab.SelectAll()
 
             End If
         Catch ex As Exception
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & recurl & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
             DataGridViewX3.Visible = False
             txtSearchLab.SelectAll()
         End Try
     End Sub
 
-    Sub SearchLab(pmedthod As String, recurl As String, typelab As String)
-        Dim eresponse As System.IO.StreamReader
+    Sub SearchLab(pvalue As String, recurl As String, typelab As String)
+        Dim reader As System.IO.StreamReader
         Dim resulttext As String
         Dim strData As System.Data.DataTable
         Dim valuerequest As System.Net.WebRequest
-        Dim uri As String = db.server_url + recurl + pmedthod + typelab
+        Dim uri As String = db.server_url + recurl + pvalue + typelab
 
         valuerequest = System.Net.WebRequest.Create(uri)
         valuerequest.Method = "GET"
@@ -239,8 +239,8 @@ Public Class frmSendLab
         Dim getresponse As System.Net.WebResponse
         getresponse = valuerequest.GetResponse()
         Console.WriteLine(CType(getresponse, System.Net.HttpWebResponse).StatusDescription)
-        eresponse = New System.IO.StreamReader(getresponse.GetResponseStream())
-        resulttext = eresponse.ReadToEnd()
+        reader = New System.IO.StreamReader(getresponse.GetResponseStream())
+        resulttext = reader.ReadToEnd()
         getresponse.Close()
         strData = TryCast(JsonConvert.DeserializeObject(resulttext, GetType(DataTable)), DataTable)
 
@@ -259,13 +259,13 @@ Public Class frmSendLab
                 DataGridViewX1.DataSource = strData
                 DataGridViewX1.Focus()
             Else
-                MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
+                MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
                 DataGridViewX1.Visible = False
                 txtSearchLab.SelectAll()
 
             End If
         Catch ex As Exception
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
             DataGridViewX1.Visible = False
             txtSearchLab.SelectAll()
         End Try
@@ -331,9 +331,9 @@ Public Class frmSendLab
             For i As Integer = 0 To DataGridViewX3.Rows.Count - 2
 
                 requrl = db.server_url + "/registerlbbk"
-                Dim sendlabResponse As System.Net.WebRequest
-                sendlabResponse = WebRequest.Create(requrl)
-                sendlabResponse.Method = "POST"
+                Dim sendlabRequest As System.Net.WebRequest
+                sendlabRequest = WebRequest.Create(requrl)
+                sendlabRequest.Method = "POST"
 
                 ' Column 0 must hold the lab code and column 1 the name. Manual picks and routine
                 ' panels both fill the grid in that order.
@@ -346,19 +346,19 @@ Public Class frmSendLab
                 Dim passdata As String = "{""labcode"":" & JsonConvert.ToString(plabcode) & ",""vn"":" & JsonConvert.ToString(pvn) & ",""reportby"":"""",""requestby"":" & JsonConvert.ToString(db.pcu_name) & ",""vstdttm"":" & JsonConvert.ToString(pDateTime) & ",""c2automate"":"""",""hn"":" & JsonConvert.ToString(txtHn.Text) & ",""an"":""0"",""senddate"":" & JsonConvert.ToString(datetx) & ",""sendtime"":" & JsonConvert.ToString(sendtime) & ",""srvtime"":""0"",""pttype"":" & JsonConvert.ToString(pttypeid) & ",""hcode"":"""",""approve"":"""",""lcomment"":"""",""labcomment"":"""",""labgroup"":""1"",""pdffile"":"""",""acceptby"":"""",""accepttime"":""""}"
 
                 Dim postByte As Byte() = System.Text.Encoding.UTF8.GetBytes(passdata)
-                sendlabResponse.ContentType = "application/json"
-                sendlabResponse.ContentLength = postByte.Length
-                sendlabResponse.Headers.Add("Authorization", "Bearer " + db.jwt_token)
-                datastream = sendlabResponse.GetRequestStream()
+                sendlabRequest.ContentType = "application/json"
+                sendlabRequest.ContentLength = postByte.Length
+                sendlabRequest.Headers.Add("Authorization", "Bearer " + db.jwt_token)
+                datastream = sendlabRequest.GetRequestStream()
                 datastream.Write(postByte, 0, postByte.Length)
                 datastream.Close()
-                response = sendlabResponse.GetResponse()
+                response = sendlabRequest.GetResponse()
                 Console.WriteLine(CType(response, System.Net.HttpWebResponse).StatusDescription)
                 datastream = response.GetResponseStream()
                 Dim sendreader As New System.IO.StreamReader(response.GetResponseStream)
                 Dim responseFromServer As String = sendreader.ReadToEnd
                 response.Close()
-                sendlabResponse = Nothing
+                sendlabRequest = Nothing
                 response = Nothing
                 datastream = Nothing
                 responseFromServer = Nothing
@@ -428,12 +428,12 @@ Public Class frmSendLab
         ButtonX2.Enabled = True
 
     End Sub
-    Sub ListLab(recurl As String, pmedthod As String, pcucode As String)
-        Dim eresponse As System.IO.StreamReader
+    Sub ListLab(recurl As String, pvalue As String, pcucode As String)
+        Dim reader As System.IO.StreamReader
         Dim resulttext As String
         Dim strData As System.Data.DataTable
         Dim valuerequest As System.Net.WebRequest
-        Dim uri As String = db.server_url + recurl + pmedthod + pcucode
+        Dim uri As String = db.server_url + recurl + pvalue + pcucode
 
         valuerequest = System.Net.WebRequest.Create(uri)
         valuerequest.Method = "GET"
@@ -442,8 +442,8 @@ Public Class frmSendLab
         Dim getresponse As System.Net.WebResponse
         getresponse = valuerequest.GetResponse()
         Console.WriteLine(CType(getresponse, System.Net.HttpWebResponse).StatusDescription)
-        eresponse = New System.IO.StreamReader(getresponse.GetResponseStream())
-        resulttext = eresponse.ReadToEnd()
+        reader = New System.IO.StreamReader(getresponse.GetResponseStream())
+        resulttext = reader.ReadToEnd()
         getresponse.Close()
         strData = TryCast(JsonConvert.DeserializeObject(resulttext, GetType(DataTable)), DataTable)
 

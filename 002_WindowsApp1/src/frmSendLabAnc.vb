@@ -16,8 +16,8 @@ Public Class frmSendLabAnc
     ''' their own local of the same name instead.
     ''' </summary>
     Dim pttypeid, pday, pDateTime, pvn, pMale As String
-    Sub ShowPerson(ByVal pmedthod As String, ByVal recurl As String)
-        Dim request As WebRequest = WebRequest.Create(server_url & recurl & pmedthod)
+    Sub ShowPerson(ByVal pvalue As String, ByVal recurl As String)
+        Dim request As WebRequest = WebRequest.Create(server_url & recurl & pvalue)
         ' Reset before the request so a lookup that fails before column 7 is read leaves no value
         ' from the previous patient.
         pMale = vbNullString
@@ -68,7 +68,7 @@ Public Class frmSendLabAnc
 
 
         Catch ex As Exception
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหากรุณาลงทะเบียน", vbCritical, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหากรุณาลงทะเบียน", vbCritical, "ผลการค้นหา")
             ClearData()
 
         End Try
@@ -136,9 +136,9 @@ Public Class frmSendLabAnc
         dataStream.Close()
         response.Close()
     End Sub
-    Public Sub SearchLab(ByVal pmedthod As String, ByVal recurl As String, ByVal typelab As String)
+    Public Sub SearchLab(ByVal pvalue As String, ByVal recurl As String, ByVal typelab As String)
 
-        Dim request As WebRequest = WebRequest.Create(server_url & recurl & pmedthod & typelab)
+        Dim request As WebRequest = WebRequest.Create(server_url & recurl & pvalue & typelab)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & jwt_token)
@@ -162,21 +162,21 @@ Public Class frmSendLabAnc
                 DataGridViewX1.DataSource = dt
                 DataGridViewX1.Focus()
             Else
-                MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", vbCritical, "ผลการค้นหา")
+                MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหา", vbCritical, "ผลการค้นหา")
                 DataGridViewX1.Visible = False
                 txtSearchLab.SelectAll()
 
             End If
 
         Catch ex As Exception
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", vbCritical, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหา", vbCritical, "ผลการค้นหา")
             DataGridViewX1.Visible = False
             txtSearchLab.SelectAll()
         End Try
     End Sub
-    Public Sub ListLab(ByVal recurl As String, ByVal pmedthod As String, ByVal pcucode As String)
+    Public Sub ListLab(ByVal recurl As String, ByVal pvalue As String, ByVal pcucode As String)
 
-        Dim request As WebRequest = WebRequest.Create(server_url & recurl & pmedthod & pcucode)
+        Dim request As WebRequest = WebRequest.Create(server_url & recurl & pvalue & pcucode)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & jwt_token)
@@ -491,12 +491,12 @@ Public Class frmSendLabAnc
             End If
         End If
     End Sub
-    Public Sub SearchLabRoutein(ByVal pmedthod As String, ByVal recurl As String)
+    Public Sub SearchLabRoutein(ByVal recurl As String, ByVal pvalue As String)
 
-        ' Here pmedthod carries the path and recurl the query value, the reverse of SearchLab and
+        ' Here recurl carries the path and pvalue the query value, the reverse of SearchLab and
         ' ShowPerson. For example, "/labroutein?typelab=" and "2" give server_url &
         ' "/labroutein?typelab=2".
-        Dim request As WebRequest = WebRequest.Create(server_url & pmedthod & recurl)
+        Dim request As WebRequest = WebRequest.Create(server_url & recurl & pvalue)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & jwt_token)
@@ -526,7 +526,7 @@ Public Class frmSendLabAnc
                 ButtonX2.Enabled = True
                 ButtonX1.Focus()
             Else
-                MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", vbCritical, "ผลการค้นหา")
+                MsgBox("ไม่พบข้อมูล : " & recurl & " ที่ค้นหา", vbCritical, "ผลการค้นหา")
                 DataGridViewX3.Visible = False
 
                 txtSearchLab.SelectAll()
@@ -535,7 +535,7 @@ Public Class frmSendLabAnc
 
 
         Catch ex As Exception
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", vbCritical, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & recurl & " ที่ค้นหา", vbCritical, "ผลการค้นหา")
             DataGridViewX3.Visible = False
             txtSearchLab.SelectAll()
 

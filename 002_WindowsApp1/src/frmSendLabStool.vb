@@ -32,11 +32,11 @@ Public Class frmSendLabStool
     End Sub
 
 
-    Sub ShowPerson(pmedthod As String, recurl As String)
+    Sub ShowPerson(pvalue As String, recurl As String)
         ' The search value is appended straight after the query key that recurl ends with.
-        Dim urls = server_url & recurl & pmedthod
+        Dim url = server_url & recurl & pvalue
 
-        Dim request As WebRequest = WebRequest.Create(urls)
+        Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & jwt_token)
@@ -46,11 +46,11 @@ Public Class frmSendLabStool
             Dim response As WebResponse = request.GetResponse()
             Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
             Dim reader As New StreamReader(response.GetResponseStream())
-            Dim sqlstatus As String = reader.ReadToEnd()
+            Dim responseFromServer As String = reader.ReadToEnd()
             response.Close()
             Dim dt As DataTable
 
-            dt = TryCast(JsonConvert.DeserializeObject(sqlstatus, GetType(DataTable)), DataTable)
+            dt = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
 
             ' The column positions follow the order of the service's reply. Changing that order
             ' moves the data into the wrong boxes.
@@ -79,7 +79,7 @@ Public Class frmSendLabStool
             SearchLab(txtSearchLab.Text, "/labname?labname=", "&typelab=2")
 
         Catch ex As Exception
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหากรุณาลงทะเบียน", MsgBoxStyle.Critical, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหากรุณาลงทะเบียน", MsgBoxStyle.Critical, "ผลการค้นหา")
             ClearData()
         End Try
 
@@ -104,10 +104,10 @@ Public Class frmSendLabStool
         ButtonX1.Enabled = False
         ButtonX2.Enabled = False
     End Sub
-    Sub ListLab(recurl As String, pmedthod As String, pcucode As String)
-        Dim urls = server_url & recurl & pmedthod & pcucode
+    Sub ListLab(recurl As String, pvalue As String, pcucode As String)
+        Dim url = server_url & recurl & pvalue & pcucode
 
-        Dim request As WebRequest = WebRequest.Create(urls)
+        Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & jwt_token)
@@ -115,10 +115,10 @@ Public Class frmSendLabStool
 
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim reader As New StreamReader(response.GetResponseStream())
-        Dim sqlstatus As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         Dim dt As DataTable
 
-        dt = TryCast(JsonConvert.DeserializeObject(sqlstatus, GetType(DataTable)), DataTable)
+        dt = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
 
         Try
             ' One row or more shows the history grid. Zero rows or a null table hides it.
@@ -150,20 +150,20 @@ Public Class frmSendLabStool
             SearchLab(txtSearchLab.Text, "/labname?labname=", "&typelab=2")
         End If
     End Sub
-    Sub SearchLab(pmedthod As String, recurl As String, typelab As String)
-        Dim urls = server_url & recurl & pmedthod & typelab
+    Sub SearchLab(pvalue As String, recurl As String, typelab As String)
+        Dim url = server_url & recurl & pvalue & typelab
 
-        Dim request As WebRequest = WebRequest.Create(urls)
+        Dim request As WebRequest = WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & jwt_token)
         Dim response As WebResponse = request.GetResponse()
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim reader As New StreamReader(response.GetResponseStream())
-        Dim sqlstatus As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         Dim dt As DataTable
 
-        dt = TryCast(JsonConvert.DeserializeObject(sqlstatus, GetType(DataTable)), DataTable)
+        dt = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
 
         Try
             ' Any result enables saving. Zero rows reports not found and leaves the picked list as
@@ -186,13 +186,13 @@ Public Class frmSendLabStool
                 ButtonX1.Enabled = True
                 ButtonX2.Enabled = True
             Else
-                MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
+                MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
                 DataGridViewX1.Visible = False
                 txtSearchLab.SelectAll()
             End If
 
         Catch ex As Exception
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
             DataGridViewX1.Visible = False
             txtSearchLab.SelectAll()
         End Try
@@ -257,7 +257,7 @@ Public Class frmSendLabStool
         ''insert
         Dim datenow As String
         Dim timenow As String
-        Dim sendstatus As WebResponse
+        Dim response As WebResponse
         Dim Requestlabcode As String
         Dim PLabName As String
         ' The date uses the same en-US culture for a Gregorian year. The time is "HHmm" with no
@@ -310,18 +310,18 @@ Public Class frmSendLabStool
             stream.Write(data, 0, data.Length)
 
             stream.Close()
-            sendstatus = request.GetResponse()
+            response = request.GetResponse()
 
-            Console.WriteLine(CType(sendstatus, HttpWebResponse).StatusDescription)
+            Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
 
-            stream = sendstatus.GetResponseStream()
+            stream = response.GetResponseStream()
 
             Dim reader As New StreamReader(stream)
-            Dim sqlstatus As String = reader.ReadToEnd()
+            Dim responseFromServer As String = reader.ReadToEnd()
             request = Nothing
-            sendstatus = Nothing
+            response = Nothing
             stream = Nothing
-            sqlstatus = Nothing
+            responseFromServer = Nothing
             reader = Nothing
 
         Next

@@ -435,17 +435,17 @@ Public Class frmexportanc
         Dim colcnt As Integer = DataGridViewX1.Columns.Count
 
         ' Add table Its Column Name header
-        For Each dcWelc As Object In DataGridViewX1.Columns
+        For Each column As Object In DataGridViewX1.Columns
             ' Excel cells are 1-based, so grid column 0 goes to Excel column 1. Row 1 holds the
             ' column names.
-            oSheet.Cells(1, dcWelc.Index + 1).Value = dcWelc.Name
+            oSheet.Cells(1, column.Index + 1).Value = column.Name
         Next
 
         ' Add table Date of the data
-        For rowcnt As Integer = 0 To DataGridViewX1.Rows.Count - 1
-            For colcntcooor As Integer = 0 To colcnt - 1
+        For rowIndex As Integer = 0 To DataGridViewX1.Rows.Count - 1
+            For colIndex As Integer = 0 To colcnt - 1
                 ' Data starts at Excel row 2, below the header, so grid row 0 is written to row 2.
-                oSheet.Cells(rowcnt + 2, colcntcooor + 1).Value = DataGridViewX1.Item(colcntcooor, rowcnt).Value
+                oSheet.Cells(rowIndex + 2, colIndex + 1).Value = DataGridViewX1.Item(colIndex, rowIndex).Value
             Next
         Next
 

@@ -8,132 +8,132 @@ Imports Excel = Microsoft.Office.Interop.Excel
 Public Class frmexportncd
     Public Sub createtablencd()
 
-        Dim u As String = db.server_url & "/createtablencd"
-        Dim req_createTablencd As WebRequest = WebRequest.Create(u)
-        req_createTablencd.Method = "POST"
-        req_createTablencd.ContentType = "application/json"
-        req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
+        Dim url As String = db.server_url & "/createtablencd"
+        Dim request As WebRequest = WebRequest.Create(url)
+        request.Method = "POST"
+        request.ContentType = "application/json"
+        request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
-        Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
+        Dim response As WebResponse = request.GetResponse()
+        Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
 
-        Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
+        Dim sr As New StreamReader(response.GetResponseStream())
 
-        Dim result_createTablencd As String = sr.ReadToEnd()
-        response_createTablencd.Close()
+        Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
         inserttablencd(db.user_token, db.pcu_code)
 
     End Sub
     Public Sub updatetablebun()
 
-        Dim u As String = db.server_url & "/updatetablebun"
-        Dim req_createTablencd As WebRequest = WebRequest.Create(u)
-        req_createTablencd.Method = "POST"
-        req_createTablencd.ContentType = "application/json"
-        req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
+        Dim url As String = db.server_url & "/updatetablebun"
+        Dim request As WebRequest = WebRequest.Create(url)
+        request.Method = "POST"
+        request.ContentType = "application/json"
+        request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
-        Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
+        Dim response As WebResponse = request.GetResponse()
+        Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
 
-        Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
+        Dim sr As New StreamReader(response.GetResponseStream())
 
-        Dim result_createTablencd As String = sr.ReadToEnd()
-        response_createTablencd.Close()
+        Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
 
     End Sub
     Public Sub updatetabletg()
 
-        Dim u As String = db.server_url & "/updatetabletg"
-        Dim req_createTablencd As WebRequest = WebRequest.Create(u)
-        req_createTablencd.Method = "POST"
-        req_createTablencd.ContentType = "application/json"
-        req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
+        Dim url As String = db.server_url & "/updatetabletg"
+        Dim request As WebRequest = WebRequest.Create(url)
+        request.Method = "POST"
+        request.ContentType = "application/json"
+        request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
-        Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
+        Dim response As WebResponse = request.GetResponse()
+        Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
 
-        Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
+        Dim sr As New StreamReader(response.GetResponseStream())
 
-        Dim result_createTablencd As String = sr.ReadToEnd()
-        response_createTablencd.Close()
+        Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
 
     End Sub
     Public Sub updatetablelchol()
 
-        Dim u As String = db.server_url & "/updatetablelcholncd"
-        Dim req_createTablencd As WebRequest = WebRequest.Create(u)
-        req_createTablencd.Method = "POST"
-        req_createTablencd.ContentType = "application/json"
-        req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
+        Dim url As String = db.server_url & "/updatetablelcholncd"
+        Dim request As WebRequest = WebRequest.Create(url)
+        request.Method = "POST"
+        request.ContentType = "application/json"
+        request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
-        Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
+        Dim response As WebResponse = request.GetResponse()
+        Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
 
-        Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
+        Dim sr As New StreamReader(response.GetResponseStream())
 
-        Dim result_createTablencd As String = sr.ReadToEnd()
-        response_createTablencd.Close()
+        Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
 
     End Sub
     Public Sub updatetablehba1c()
 
-        Dim u As String = db.server_url & "/updatetablehba1c"
-        Dim req_createTablencd As WebRequest = WebRequest.Create(u)
-        req_createTablencd.Method = "POST"
-        req_createTablencd.ContentType = "application/json"
-        req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
+        Dim url As String = db.server_url & "/updatetablehba1c"
+        Dim request As WebRequest = WebRequest.Create(url)
+        request.Method = "POST"
+        request.ContentType = "application/json"
+        request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
-        Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
+        Dim response As WebResponse = request.GetResponse()
+        Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
 
-        Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
+        Dim sr As New StreamReader(response.GetResponseStream())
 
-        Dim result_createTablencd As String = sr.ReadToEnd()
-        response_createTablencd.Close()
+        Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
 
     End Sub
     Public Sub updatetablegfr()
 
-        Dim u As String = db.server_url & "/updatetablegfr"
-        Dim req_createTablencd As WebRequest = WebRequest.Create(u)
-        req_createTablencd.Method = "POST"
-        req_createTablencd.ContentType = "application/json"
-        req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
+        Dim url As String = db.server_url & "/updatetablegfr"
+        Dim request As WebRequest = WebRequest.Create(url)
+        request.Method = "POST"
+        request.ContentType = "application/json"
+        request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
-        Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
+        Dim response As WebResponse = request.GetResponse()
+        Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
 
-        Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
+        Dim sr As New StreamReader(response.GetResponseStream())
 
-        Dim result_createTablencd As String = sr.ReadToEnd()
-        response_createTablencd.Close()
+        Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
 
     End Sub
     Public Sub deletetablencd()
 
-        Dim u As String = db.server_url & "/deletetablencd"
-        Dim req_createTablencd As WebRequest = WebRequest.Create(u)
-        req_createTablencd.Method = "POST"
-        req_createTablencd.ContentType = "application/json"
-        req_createTablencd.Headers.Add("Authorization", "Bearer " + db.jwt_token)
+        Dim url As String = db.server_url & "/deletetablencd"
+        Dim request As WebRequest = WebRequest.Create(url)
+        request.Method = "POST"
+        request.ContentType = "application/json"
+        request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
 
-        Dim response_createTablencd As WebResponse = req_createTablencd.GetResponse()
-        Console.WriteLine(DirectCast(response_createTablencd, HttpWebResponse).StatusDescription)
+        Dim response As WebResponse = request.GetResponse()
+        Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
 
-        Dim sr As New StreamReader(response_createTablencd.GetResponseStream())
+        Dim sr As New StreamReader(response.GetResponseStream())
 
-        Dim result_createTablencd As String = sr.ReadToEnd()
-        response_createTablencd.Close()
+        Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
     End Sub
     Public Sub inserttablencd(userid As String, pcucode As String)
-        Dim u As String = db.server_url & "/inserttablencd"
+        Dim url As String = db.server_url & "/inserttablencd"
         ' Both dates use en-US so the Gregorian calendar and ASCII digits apply whatever the
         ' machine culture is, e.g. 31 Jan 2020 becomes "2020-01-31" for the server and the query
         ' string.
         Dim datestr = dtpStr.Value.ToString("yyyy-MM-dd", New CultureInfo("en-US"))
         Dim datestp = dtpStp.Value.ToString("yyyy-MM-dd", New CultureInfo("en-US"))
 
-        Dim req As WebRequest = WebRequest.Create(u)
+        Dim req As WebRequest = WebRequest.Create(url)
         req.Method = "POST"
         Dim stdJson As String
         ' An administrator account sends the unit picked in the combo as both userid and pcucode;
@@ -181,18 +181,18 @@ Public Class frmexportncd
     ''' </summary>
     Public Sub ShowNcd(strdate As String, stpdate As String, userid As String, pcucode As String)
 
-        Dim u As String = db.server_url & strdate & stpdate & userid & pcucode
-        Dim reqremedicine As WebRequest = WebRequest.Create(u)
-        reqremedicine.Method = "GET"
-        reqremedicine.ContentType = "application/json"
-        reqremedicine.Headers.Add("Authorization", "Bearer " + db.jwt_token)
-        Dim responseremedicine As WebResponse = reqremedicine.GetResponse()
-        Console.WriteLine(DirectCast(responseremedicine, HttpWebResponse).StatusDescription)
-        Dim srremedicine As New StreamReader(responseremedicine.GetResponseStream())
-        Dim resultremedicine As String = srremedicine.ReadToEnd()
-        responseremedicine.Close()
+        Dim url As String = db.server_url & strdate & stpdate & userid & pcucode
+        Dim request As WebRequest = WebRequest.Create(url)
+        request.Method = "GET"
+        request.ContentType = "application/json"
+        request.Headers.Add("Authorization", "Bearer " + db.jwt_token)
+        Dim response As WebResponse = request.GetResponse()
+        Console.WriteLine(DirectCast(response, HttpWebResponse).StatusDescription)
+        Dim sr As New StreamReader(response.GetResponseStream())
+        Dim responseFromServer As String = sr.ReadToEnd()
+        response.Close()
 
-        Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(resultremedicine, GetType(DataTable)), DataTable)
+        Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
 
         ' If the body is not a JSON table, dt is Nothing; the Catch then empties the grid, hides
         ' the export button and shows the error.
@@ -247,11 +247,11 @@ Public Class frmexportncd
         ' The second-resolution timestamp names the file, e.g.
         ' C:\ExportLab\ncd20200131143005.xlsx. Two exports in the same second get the same name,
         ' and the folder is created when missing.
-        Dim datestart As String = Date.Now.ToString("yyyyMMddHHmmss")
-        Dim _Description As String = "C:\ExportLab\ncd" & datestart & ".xlsx"
+        Dim timestamp As String = Date.Now.ToString("yyyyMMddHHmmss")
+        Dim fileName As String = "C:\ExportLab\ncd" & timestamp & ".xlsx"
 
         Dim excelApp As Excel.Application = Nothing
-        Dim workBoot As Excel.Workbook
+        Dim workBook As Excel.Workbook
         Dim workSheet As Excel.Worksheet
         Dim misValue As Object
 
@@ -266,11 +266,11 @@ Public Class frmexportncd
             Exit Sub
         End If
         misValue = System.Reflection.Missing.Value
-        workBoot = excelApp.Workbooks.Add(misValue)
-        workSheet = workBoot.Sheets("sheet1")
+        workBook = excelApp.Workbooks.Add(misValue)
+        workSheet = workBook.Sheets("sheet1")
 
-        Dim col As Integer
-        col = DataGridViewX1.Columns.Count
+        Dim colCount As Integer
+        colCount = DataGridViewX1.Columns.Count
         For Each column In DataGridViewX1.Columns
             ' Excel cells are 1-based, so grid column 0 goes to column A, and row 1 holds the
             ' headers.
@@ -279,7 +279,7 @@ Public Class frmexportncd
 
         For row = 0 To DataGridViewX1.Rows.Count - 1
             Dim colIndex As Integer = 0
-            Do Until colIndex = col
+            Do Until colIndex = colCount
                 ' Grid row 0 goes to sheet row 2, under the headers. The grid indexer takes the
                 ' column first, then the row.
                 workSheet.Cells(row + 2, colIndex + 1).Value = DataGridViewX1(colIndex, row).Value
@@ -290,19 +290,19 @@ Public Class frmexportncd
 
         Try
             My.Computer.FileSystem.CreateDirectory("C:\ExportLab")
-            workBoot.SaveAs(_Description)
+            workBook.SaveAs(fileName)
         Catch ex As Exception
             MsgBox("ส่งออกไม่สำเร็จ " & ex.Message, MsgBoxStyle.Critical, "ผลการส่งออก")
             Exit Sub
         Finally
-            workBoot.Close()
+            workBook.Close()
             excelApp.Quit()
         End Try
-        MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & _Description, vbInformation, "ผลการส่งออก")
+        MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & fileName, vbInformation, "ผลการส่งออก")
     End Sub
     Public Sub ShowPcuCode()
-        Dim u As String = db.server_url & "/loadpcucode"
-        Dim reqpcucode As WebRequest = WebRequest.Create(u)
+        Dim url As String = db.server_url & "/loadpcucode"
+        Dim reqpcucode As WebRequest = WebRequest.Create(url)
         reqpcucode.Method = "GET"
         reqpcucode.ContentType = "application/json"
         reqpcucode.Headers.Add("Authorization", "Bearer " + db.jwt_token)

@@ -23,7 +23,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
         inserttablepcc(user_token, pcu_code)
     End Sub
@@ -102,7 +102,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Public Sub updatetablek()
@@ -115,7 +115,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Public Sub updatetablena()
@@ -128,7 +128,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Public Sub updatetablecl()
@@ -141,7 +141,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Public Sub updatetableco2()
@@ -154,7 +154,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Public Sub updatetablefbs()
@@ -167,7 +167,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Public Sub updatetableuric()
@@ -180,7 +180,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Public Sub updatetablehba1cpcc()
@@ -193,7 +193,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Public Sub updatetabletgpcc()
@@ -206,7 +206,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Public Sub updatetablecr()
@@ -219,7 +219,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Public Sub updatetablehchol()
@@ -232,7 +232,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Public Sub updatetablelchol()
@@ -245,7 +245,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Public Sub updatetabletchol()
@@ -258,7 +258,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Public Sub ShowPcc(strdate As String, stpdate As String, userid As String, pcucode As String)
@@ -271,12 +271,12 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
         ' TryCast gives Nothing when the payload is not a table, and then dt.Rows throws inside
         ' the Try, whose Catch empties the grid and shows the error. A malformed JSON body throws
         ' from DeserializeObject, which sits outside the Try, so that error reaches the caller.
-        Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServe, GetType(DataTable)), DataTable)
+        Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
         Try
             ' The export button is shown only while the grid holds rows. An empty result clears
             ' the grid and hides the button again.
@@ -303,7 +303,7 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
     End Sub
     Private Sub frmexportpcc_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -343,9 +343,9 @@ Public Class frmexportpcc
         Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
         Dim dataStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
-        Dim responseFromServe As String = reader.ReadToEnd()
+        Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
-        Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServe, GetType(DataTable)), DataTable)
+        Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
         Try
             ' An empty unit list hides the combo, so pPcucode stays Nothing. A Nothing table
             ' throws on dt.Rows, and the catch leaves the combo visible but empty.
@@ -368,9 +368,9 @@ Public Class frmexportpcc
         _curCulture = CultureInfo.GetCultureInfo("en-US")
         ' The name is stamped to the second with 14 digits. Two exports within the same second get
         ' the same file name.
-        Dim z As String = DateTime.Now().ToString("yyyyMMddHHmmss")
+        Dim timestamp As String = DateTime.Now().ToString("yyyyMMddHHmmss")
         ' The folder is created when missing, before SaveAs.
-        Dim mslfilename = "C:\ExportLab\" & "PCC" + z + ".xlsx"
+        Dim fileName = "C:\ExportLab\" & "PCC" + timestamp + ".xlsx"
         Dim app As Microsoft.Office.Interop.Excel.Application = Nothing
         Try
             app = New Microsoft.Office.Interop.Excel.Application()
@@ -379,14 +379,14 @@ Public Class frmexportpcc
         End Try
         Dim book As Microsoft.Office.Interop.Excel.Workbook = Nothing
         Dim sheet As Microsoft.Office.Interop.Excel.Worksheet
-        Dim [Optional] As Object
+        Dim misValue As Object
         Dim cols As Integer
         If app Is Nothing Then
             MessageBox.Show("Excel is not Install.")
             Exit Sub
         End If
-        [Optional] = System.Reflection.Missing.Value
-        book = app.Workbooks.Add([Optional])
+        misValue = System.Reflection.Missing.Value
+        book = app.Workbooks.Add(misValue)
         ' The sheet is looked up by name, so this depends on the default first sheet of the new
         ' workbook.
         sheet = book.Sheets("sheet1")
@@ -412,7 +412,7 @@ Public Class frmexportpcc
         ' SaveAs options at their defaults.
         Try
             My.Computer.FileSystem.CreateDirectory("C:\ExportLab")
-            book.SaveAs(mslfilename, Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlNoChange, Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value)
+            book.SaveAs(fileName, Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlNoChange, Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value)
         Catch ex As Exception
             MsgBox("ส่งออกไม่สำเร็จ " & ex.Message, MsgBoxStyle.Critical, "ผลการส่งออก")
             Exit Sub
@@ -422,7 +422,7 @@ Public Class frmexportpcc
             book.Close()
             app.Quit()
         End Try
-        MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & mslfilename, MsgBoxStyle.Information, "ผลการส่งออก")
+        MsgBox("ส่งออกสำเร็จ จัดเก็บไฟล์ที่ " & fileName, MsgBoxStyle.Information, "ผลการส่งออก")
     End Sub
 
 End Class

@@ -234,9 +234,9 @@ Public Class frmexportstool
         _curCulture = Globalization.CultureInfo.GetCultureInfo("en-US")
         ' The name is stamped to the second, so two exports in the same second get the same file
         ' name.
-        Dim names = Date.Now.ToString("yyyyMMddHHmmss")
+        Dim timestamp = Date.Now.ToString("yyyyMMddHHmmss")
         ' The folder is created when missing.
-        Dim linkfilename As String = "C:\ExportLab\stool" & names & ".xlsx"
+        Dim linkfilename As String = "C:\ExportLab\stool" & timestamp & ".xlsx"
 
         Dim xla As Excel.Application = Nothing
         Try
@@ -263,7 +263,7 @@ Public Class frmexportstool
         '//-------------------------------------------------------//
 
         '//**---จำนวน Column---**//
-        Dim collumCount As Integer = DataGridViewX1.Columns.Count
+        Dim colCount As Integer = DataGridViewX1.Columns.Count
         '//-------------------//
 
         '//**---สร้าง Header ใส่ชื่อ Column---**//
@@ -275,7 +275,7 @@ Public Class frmexportstool
 
         '//**---ใส่ Data---**//
         For i = 0 To DataGridViewX1.Rows.Count - 1
-            For j = 0 To collumCount - 1
+            For j = 0 To colCount - 1
                 ' Data starts on row 2, below the header. Grid cell (column 0, row 0) goes to A2.
                 ' The indexer takes the column first, then the row.
                 xlWs.Cells(i + 2, j + 1).Value = DataGridViewX1(j, i).Value

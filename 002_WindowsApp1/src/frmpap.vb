@@ -31,9 +31,9 @@ Public Class frmpap
     Dim pday As String
     Dim pDateTime As String
     Dim pvn As String
-    Public Sub ShowPerson(pmedthod As String, recurl As String)
+    Public Sub ShowPerson(pvalue As String, recurl As String)
 
-        Dim url = server_url & recurl & pmedthod
+        Dim url = server_url & recurl & pvalue
 
         Dim httpreq = CType(WebRequest.Create(url), HttpWebRequest)
 
@@ -46,9 +46,9 @@ Public Class frmpap
         Try
             ' GetResponse throws WebException on an HTTP error. This call sits inside the Try, so
             ' such errors are turned into the not-found message too.
-            Dim httpxx = httpreq.GetResponse()
-            Console.WriteLine(CType(httpxx, HttpWebResponse).StatusDescription)
-            Dim sr = New StreamReader(httpxx.GetResponseStream())
+            Dim response = httpreq.GetResponse()
+            Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
+            Dim sr = New StreamReader(response.GetResponseStream())
             Dim responseText = sr.ReadToEnd()
             ' The body must be a JSON array of flat objects to become a DataTable.
             Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseText, GetType(DataTable)), DataTable)
@@ -79,7 +79,7 @@ Public Class frmpap
             SearchLab(txtSearchLab.Text, "/labname?labname=", "&typelab=3")
 
         Catch ex As Exception
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหากรุณาลงทะเบียน", vbCritical + vbOKOnly, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหากรุณาลงทะเบียน", vbCritical + vbOKOnly, "ผลการค้นหา")
             ClearData()
         End Try
 
@@ -106,8 +106,8 @@ Public Class frmpap
         ButtonX1.Enabled = False
         ButtonX2.Enabled = False
     End Sub
-    Public Sub ListLab(recurl As String, pmedthod As String, pcucode As String)
-        Dim url = server_url & recurl & pmedthod & pcucode
+    Public Sub ListLab(recurl As String, pvalue As String, pcucode As String)
+        Dim url = server_url & recurl & pvalue & pcucode
 
         Dim httpreq = CType(WebRequest.Create(url), HttpWebRequest)
 
@@ -117,9 +117,9 @@ Public Class frmpap
         httpreq.Headers.Add("Authorization", "Bearer " & jwt_token)
 
 
-        Dim httpxx = httpreq.GetResponse()
-        Console.WriteLine(CType(httpxx, HttpWebResponse).StatusDescription)
-        Dim sr = New StreamReader(httpxx.GetResponseStream())
+        Dim response = httpreq.GetResponse()
+        Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
+        Dim sr = New StreamReader(response.GetResponseStream())
         Dim responseText = sr.ReadToEnd()
         Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseText, GetType(DataTable)), DataTable)
 
@@ -194,9 +194,9 @@ Public Class frmpap
             SearchLab(txtSearchLab.Text, "/labname?labname=", "&typelab=3")
         End If
     End Sub
-    Public Sub SearchLab(pmedthod As String, recurl As String, typelab As String)
+    Public Sub SearchLab(pvalue As String, recurl As String, typelab As String)
 
-        Dim url = server_url & recurl & pmedthod & typelab
+        Dim url = server_url & recurl & pvalue & typelab
 
         Dim httpreq = CType(WebRequest.Create(url), HttpWebRequest)
 
@@ -206,9 +206,9 @@ Public Class frmpap
         httpreq.Headers.Add("Authorization", "Bearer " & jwt_token)
 
 
-        Dim httpxx = httpreq.GetResponse()
-        Console.WriteLine(CType(httpxx, HttpWebResponse).StatusDescription)
-        Dim sr = New StreamReader(httpxx.GetResponseStream())
+        Dim response = httpreq.GetResponse()
+        Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
+        Dim sr = New StreamReader(response.GetResponseStream())
         Dim responseText = sr.ReadToEnd()
         Dim dt As DataTable = TryCast(JsonConvert.DeserializeObject(responseText, GetType(DataTable)), DataTable)
 
@@ -234,13 +234,13 @@ Public Class frmpap
                 ButtonX2.Enabled = True
 
             Else
-                MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", vbCritical + vbOKOnly, "ผลการค้นหา")
+                MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหา", vbCritical + vbOKOnly, "ผลการค้นหา")
                 DataGridViewX1.Visible = False
                 txtSearchLab.SelectAll()
             End If
         Catch ex As Exception
 
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", vbCritical + vbOKOnly, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหา", vbCritical + vbOKOnly, "ผลการค้นหา")
             DataGridViewX1.Visible = False
             txtSearchLab.SelectAll()
         End Try
@@ -299,9 +299,9 @@ Public Class frmpap
         ' is left on for this grid. If only the placeholder exists, nothing is posted, but the
         ' visit is still updated below.
         For i = 0 To DataGridViewX3.Rows.Count - 2
-            Dim urls = server_url & "/registerlbbk"
+            Dim url = server_url & "/registerlbbk"
 
-            Dim httpreq = CType(WebRequest.Create(urls), HttpWebRequest)
+            Dim httpreq = CType(WebRequest.Create(url), HttpWebRequest)
             httpreq.Method = WebRequestMethods.Http.Post
             labcode = DataGridViewX3.Rows(i).Cells(0).Value
             labname = DataGridViewX3.Rows(i).Cells(1).Value
@@ -323,14 +323,14 @@ Public Class frmpap
 
             ' Each row is posted separately. A failed response throws here, leaving earlier rows
             ' already sent and skipping the visit update.
-            Dim httpxx = httpreq.GetResponse()
-            Console.WriteLine(CType(httpxx, HttpWebResponse).StatusDescription)
-            newStream = httpxx.GetResponseStream()
-            Dim sr1 = New StreamReader(httpxx.GetResponseStream())
+            Dim response = httpreq.GetResponse()
+            Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
+            newStream = response.GetResponseStream()
+            Dim sr1 = New StreamReader(response.GetResponseStream())
             Dim responseText = sr1.ReadToEnd()
-            httpxx.Close()
+            response.Close()
             httpreq = Nothing
-            httpxx = Nothing
+            response = Nothing
             newStream = Nothing
             responseText = Nothing
             sr1 = Nothing
@@ -352,9 +352,9 @@ Public Class frmpap
         txtSearchHn.Focus()
     End Sub
     Public Sub UpdateOvstLabType()
-        Dim urls = server_url & "/updatelabtype"
+        Dim url = server_url & "/updatelabtype"
 
-        Dim httpreq = CType(WebRequest.Create(urls), HttpWebRequest)
+        Dim httpreq = CType(WebRequest.Create(url), HttpWebRequest)
 
         httpreq.Method = WebRequestMethods.Http.Post
         Dim labtype = "2"
@@ -373,14 +373,14 @@ Public Class frmpap
         newStream.Write(byteArray, 0, byteArray.Length)
         newStream.Close()
 
-        Dim httpxx = httpreq.GetResponse()
-        Console.WriteLine(CType(httpxx, HttpWebResponse).StatusDescription)
-        newStream = httpxx.GetResponseStream()
+        Dim response = httpreq.GetResponse()
+        Console.WriteLine(CType(response, HttpWebResponse).StatusDescription)
+        newStream = response.GetResponseStream()
         Dim sr1 = New StreamReader(newStream)
         Dim responseText = sr1.ReadToEnd()
         sr1.Close()
         newStream.Close()
-        httpxx.Close()
+        response.Close()
 
     End Sub
 

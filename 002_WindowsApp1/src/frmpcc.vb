@@ -37,9 +37,9 @@ Public Class frmpcc
     ''' The value to search comes first and the path second. ListLab takes them in the opposite
     ''' order.
     ''' </summary>
-    Sub ShowPerson(ByVal pmedthod As String, ByVal recurl As String)
-        Dim recurls As String = db.server_url & recurl & pmedthod
-        Dim request As System.Net.WebRequest = WebRequest.Create(recurls)
+    Sub ShowPerson(ByVal pvalue As String, ByVal recurl As String)
+        Dim url As String = db.server_url & recurl & pvalue
+        Dim request As System.Net.WebRequest = WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
@@ -53,31 +53,31 @@ Public Class frmpcc
             Dim responseFromServer As String = reader.ReadToEnd()
             response.Close()
 
-            Dim data_call_pic As DataTable
+            Dim dt As DataTable
             ' TryCast gives Nothing when the reply is not a table. Reading Nothing, or Rows(0) of an
             ' empty table, throws inside the Try, which shows the not-found message and runs
             ' ClearData.
-            data_call_pic = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
+            dt = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
 
 
 
             ' Columns are read by position, so the service must keep its column order. The
             ' trailing comments name each column.
-            txtHn.Text = data_call_pic.Rows(0)(1) 'HN 
+            txtHn.Text = dt.Rows(0)(1) 'HN 
             ' Columns 0 and 3 are joined with no separator.
-            txtTHFname.Text = data_call_pic.Rows(0)(0) & data_call_pic.Rows(0)(3) 'ชื่อ
-            txtTHLname.Text = data_call_pic.Rows(0)(4) 'สกุล
-            txtCid.Text = data_call_pic.Rows(0)(2) 'CID
+            txtTHFname.Text = dt.Rows(0)(0) & dt.Rows(0)(3) 'ชื่อ
+            txtTHLname.Text = dt.Rows(0)(4) 'สกุล
+            txtCid.Text = dt.Rows(0)(2) 'CID
 
-            TextBoxX2.Text = data_call_pic.Rows(0)(5) 'rkppp = สิทธิการรักษา
-            TextBoxX1.Text = data_call_pic.Rows(0)(8) 'age 
-            pttypeid = data_call_pic.Rows(0)(6) 'pttypeid
-            pvn = data_call_pic.Rows(0)(12) 'vn
-            pDateTime = data_call_pic.Rows(0)(13) 'pDateTime
+            TextBoxX2.Text = dt.Rows(0)(5) 'rkppp = สิทธิการรักษา
+            TextBoxX1.Text = dt.Rows(0)(8) 'age 
+            pttypeid = dt.Rows(0)(6) 'pttypeid
+            pvn = dt.Rows(0)(12) 'vn
+            pDateTime = dt.Rows(0)(13) 'pDateTime
             ' The date is reformatted as yyyy-MM-dd with en-US so the year is Gregorian, then a
             ' space and column 11 are appended. Date.Parse reads column 13 with the machine's
             ' current culture.
-            pDateTime = Date.Parse(pDateTime).ToString("yyyy-MM-dd", New CultureInfo("en-US")) & " " & data_call_pic.Rows(0)(11) 'pDateTime
+            pDateTime = Date.Parse(pDateTime).ToString("yyyy-MM-dd", New CultureInfo("en-US")) & " " & dt.Rows(0)(11) 'pDateTime
             txtSearchLab.Enabled = True
             ButtonX1.Enabled = True
             txtSearchLab.Focus()
@@ -87,7 +87,7 @@ Public Class frmpcc
             ' not-found message and clears the form.
             ListLab("/listsendlab?hn=", txtHn.Text, "&pcucode=" & db.pcu_code)
         Catch ex As Exception
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหากรุณาลงทะเบียน", MsgBoxStyle.Critical, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหากรุณาลงทะเบียน", MsgBoxStyle.Critical, "ผลการค้นหา")
             ClearData()
         End Try
 
@@ -113,9 +113,9 @@ Public Class frmpcc
         ButtonX2.Enabled = False
     End Sub
 
-    Sub ListLab(ByVal recurl As String, ByVal pmedthod As String, ByVal pcucode As String)
-        Dim recurls As String = db.server_url & recurl & pmedthod & pcucode
-        Dim request As System.Net.WebRequest = WebRequest.Create(recurls)
+    Sub ListLab(ByVal recurl As String, ByVal pvalue As String, ByVal pcucode As String)
+        Dim url As String = db.server_url & recurl & pvalue & pcucode
+        Dim request As System.Net.WebRequest = WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
@@ -126,15 +126,15 @@ Public Class frmpcc
         Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
 
-        Dim data_call_pic As DataTable
-        data_call_pic = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
+        Dim dt As DataTable
+        dt = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
         Try
-            If data_call_pic.Rows.Count = 1 Then
+            If dt.Rows.Count = 1 Then
                 DataGridViewX2.Visible = True
-                DataGridViewX2.DataSource = data_call_pic
-            ElseIf data_call_pic.Rows.Count > 1 Then
+                DataGridViewX2.DataSource = dt
+            ElseIf dt.Rows.Count > 1 Then
                 DataGridViewX2.Visible = True
-                DataGridViewX2.DataSource = data_call_pic
+                DataGridViewX2.DataSource = dt
 
             Else
                 DataGridViewX2.Visible = False
@@ -203,9 +203,9 @@ Public Class frmpcc
 
         End If
     End Sub
-    Sub SearchLab(ByVal pmedthod As String, ByVal recurl As String, ByVal typelab As String)
-        Dim recurls As String = db.server_url & recurl & pmedthod & typelab
-        Dim request As System.Net.WebRequest = WebRequest.Create(recurls)
+    Sub SearchLab(ByVal pvalue As String, ByVal recurl As String, ByVal typelab As String)
+        Dim url As String = db.server_url & recurl & pvalue & typelab
+        Dim request As System.Net.WebRequest = WebRequest.Create(url)
         request.Method = "GET"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", "Bearer " & db.jwt_token)
@@ -216,36 +216,36 @@ Public Class frmpcc
         Dim responseFromServer As String = reader.ReadToEnd()
         response.Close()
 
-        Dim data_call_pic As DataTable
-        data_call_pic = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
+        Dim dt As DataTable
+        dt = TryCast(JsonConvert.DeserializeObject(responseFromServer, GetType(DataTable)), DataTable)
         Try
-            If data_call_pic.Rows.Count = 1 Then
+            If dt.Rows.Count = 1 Then
                 DataGridViewX1.Visible = True
                 DataGridViewX3.Visible = True
-                DataGridViewX1.DataSource = data_call_pic
+                DataGridViewX1.DataSource = dt
                 ButtonX1.Focus()
                 ButtonX1.Enabled = True
                 ButtonX2.Enabled = True
 
-            ElseIf data_call_pic.Rows.Count > 1 Then
+            ElseIf dt.Rows.Count > 1 Then
 
                 DataGridViewX1.Visible = True
                 DataGridViewX3.Visible = True
-                DataGridViewX1.DataSource = data_call_pic
+                DataGridViewX1.DataSource = dt
                 ButtonX1.Focus()
                 ButtonX1.Enabled = True
                 ButtonX2.Enabled = True
 
             Else
                 ' Zero rows found. A Nothing reply goes to the Catch instead.
-                MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
+                MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
                 DataGridViewX1.Visible = False
                 txtSearchLab.SelectAll()
 
             End If
 
         Catch ex As Exception
-            MsgBox("ไม่พบข้อมูล : " & pmedthod & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
+            MsgBox("ไม่พบข้อมูล : " & pvalue & " ที่ค้นหา", MsgBoxStyle.Critical, "ผลการค้นหา")
             DataGridViewX1.Visible = False
             txtSearchLab.SelectAll()
         End Try
@@ -306,8 +306,8 @@ Public Class frmpcc
         For i = 0 To DataGridViewX3.Rows.Count - 2
             ' One POST is sent per test. If a call throws partway, the earlier tests stay
             ' registered, and the visit update and form reset do not run.
-            Dim recurls As String = db.server_url & "/registerlbbk"
-            Dim request As System.Net.WebRequest = WebRequest.Create(recurls)
+            Dim url As String = db.server_url & "/registerlbbk"
+            Dim request As System.Net.WebRequest = WebRequest.Create(url)
             request.Method = "POST"
 
 
@@ -369,8 +369,8 @@ Public Class frmpcc
     End Sub
     Sub UpdateOvstLabType()
 
-        Dim recurls As String = db.server_url & "/updatelabtype"
-        Dim request As System.Net.WebRequest = WebRequest.Create(recurls)
+        Dim url As String = db.server_url & "/updatelabtype"
+        Dim request As System.Net.WebRequest = WebRequest.Create(url)
         request.Method = "POST"
 
         Dim labtype As String = "p"
